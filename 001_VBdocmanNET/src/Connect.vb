@@ -379,7 +379,7 @@ Public Class Connect
             End If
             ' Unlike the copy button, this path also calls warnTrial.
             warnTrial(False)
-            addComment(VBInstance)
+            Wrapper.addComment(VBInstance)
         Catch ex As Exception
 
         End Try
@@ -407,7 +407,7 @@ Public Class Connect
             If warnExpiredBeta() Then
                 Exit Sub
             End If
-            copyAsCode(VBInstance)
+            Comment.copyAsCode(VBInstance)
         Catch ex As Exception
 
         End Try

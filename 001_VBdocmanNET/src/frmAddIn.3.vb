@@ -266,7 +266,7 @@ Partial Public Class frmAddIn
                 Me.Left = (Screen.PrimaryScreen.Bounds.Width - Me.Width) / 2
                 Me.Top = (Screen.PrimaryScreen.Bounds.Height - Me.Height) / 2
 
-                HelpProvider1.HelpNamespace = Globals.helpFile()
+                HelpProvider1.HelpNamespace = Globals.helpFile
             Catch exc As Exception
             End Try
 

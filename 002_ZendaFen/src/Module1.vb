@@ -35,14 +35,13 @@ Module Module1
         Dim retMessage As String = ""
 
         helpSystemFolder = getHelpSystemFolder()
-        ' A missing Visual Studio install makes the lookup return Nothing and Path.Combine throw;
-        ' the empty Catch lets the tool run on, and the dynamic help steps skip any folder that is
-        ' Nothing.
+        ' A missing Visual Studio install makes the lookup return Nothing, and the dynamic help
+        ' steps skip any folder that is Nothing.
         Try
             XMLLinksFolder7 = getVS7path()
             XMLLinksFolder71 = getVS71path()
-            XMLLinksFolder7 = Path.Combine(XMLLinksFolder7, "HTML\XMLLinks\1033")
-            XMLLinksFolder71 = Path.Combine(XMLLinksFolder71, "HTML\XMLLinks\1033")
+            If XMLLinksFolder7 IsNot Nothing Then XMLLinksFolder7 = Path.Combine(XMLLinksFolder7, "HTML\XMLLinks\1033")
+            If XMLLinksFolder71 IsNot Nothing Then XMLLinksFolder71 = Path.Combine(XMLLinksFolder71, "HTML\XMLLinks\1033")
         Catch ex As Exception
         End Try
         ' Parsing must come before the Logger is built, because the log path comes from -l.
