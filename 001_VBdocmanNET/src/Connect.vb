@@ -139,8 +139,8 @@ Public Class Connect
             Try
                 appPath = System.Reflection.Assembly.GetExecutingAssembly.Location
                 ' Keeps only the folder. For example "C:\AddIns\Tool.dll" becomes "C:\AddIns".
-                ' When there is no backslash, pos is 0 and the whole path is kept.
-                pos = InStrRev(appPath, "\")
+                ' When there is no directory separator, pos is 0 and the whole path is kept.
+                pos = InStrRev(appPath, IO.Path.DirectorySeparatorChar)
                 If pos Then
                     appPath = Microsoft.VisualBasic.Left(appPath, pos - 1)
                 End If
