@@ -3,6 +3,8 @@
 ''' home (HKCU, the trial and licence data) is read by Mono once at start, so the test command sets
 ''' HOME to a temporary folder before it starts the runner (README); tests refuse to run without.
 ''' </summary>
+<Assembly: CollectionBehavior(DisableTestParallelization:=True)>
+
 Module TestHome
     Private folder As String = Nothing
 

@@ -60,7 +60,8 @@ Public Class HostDocument
         For Each w As WeakReference In points
             Dim p As HostPoint = CType(w.Target, HostPoint)
             If p Is Nothing Then Continue For
-            If p.offset >= start + length Then
+            ' A point at the place of an insertion stays before the new text.
+            If p.offset > start + length OrElse length > 0 AndAlso p.offset = start + length Then
                 p.offset += shift
             ElseIf p.offset > start Then
                 p.offset = start
@@ -257,9 +258,19 @@ Public Class HostPoint
     End Sub
 
     ''' <summary>
-    ''' Formatting is left to the user; the text stays as it was inserted.
+    ''' Indents the lines from this point's line to the other point's line like the first of
+    ''' them, as the editor does for a block typed in front of a statement.
     ''' </summary>
     Public Sub SmartFormat(ByVal point As HostPoint)
+        Dim first As Integer = Math.Min(Line, point.Line)
+        Dim firstStart As Integer = doc.lineStart(first)
+        Dim indent As String = doc.text.Substring(firstStart, doc.lineEnd(firstStart) - firstStart)
+        indent = indent.Substring(0, indent.Length - indent.TrimStart(" "c, vbTab).Length)
+        For l As Integer = first + 1 To Math.Max(Line, point.Line)
+            Dim start As Integer = doc.lineStart(l)
+            Dim content As String = doc.text.Substring(start, doc.lineEnd(start) - start)
+            doc.replace(start, content.Length - content.TrimStart(" "c, vbTab).Length, indent)
+        Next
     End Sub
 
     Public Function TryToShow(Optional ByVal how As vsPaneShowHow = vsPaneShowHow.vsPaneShowCentered, Optional ByVal pointOrCount As Object = Nothing) As Boolean
