@@ -37,10 +37,73 @@ Public Class CompileTests
             Assert.Contains("Grows the circle.", grow)
             Assert.Contains("<dt>factor</dt><dd>Required. How many times larger.</dd>", grow)
             Assert.Contains("The new radius.", grow)
+            Assert.Contains("Grow(2) doubles the radius.", grow)
+            Assert.Matches("<a href=""topic_[0-9A-F]+\.htm"">Area</a>", grow)
             Assert.Contains("The radius of the circle.", page(output, "Sample.Geometry.Circle.Radius"))
             Assert.Contains("Circles are round.", page(output, "Sample.Geometry.Circle"))
             Assert.Contains("Project: Sample", VBdocmanNET.Globals.log)
         End Using
+    End Sub
+
+    <Fact>
+    Public Sub XmlCommentsGiveParametersReturnRemarksExampleAndLinks()
+        Using host As New SampleHost()
+            compile(host, host.project(1))
+            Dim multiply As String = page(IO.Path.Combine(host.folder, "Sample", "VBdoc"), "Sample.Helpers.Tools.Multiply")
+            Assert.Contains("Multiplies two numbers.", multiply)
+            Assert.Contains("<dt>a</dt><dd>Required. The first factor.</dd>", multiply)
+            Assert.Contains("<p>The product.</p>", multiply)
+            Assert.Contains("Only whole numbers.", multiply)
+            Assert.Contains("Multiply(2, 3) gives 6.", multiply)
+            Assert.Matches("<a href=""topic_[0-9A-F]+\.htm"">Add</a>", multiply)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub SettingsAreSavedToTheProjectAndFilterTheMembers()
+        Dim folder As String
+        Using host As New SampleHost()
+            folder = host.folder
+            VBdocmanNET.Globals.comNonCommented = False
+            VBdocmanNET.Globals.comEvent = False
+            VBdocmanNET.Globals.titlePageText = "Saved title"
+            Settings.saveSettings(CType(host.dte.proxy, EnvDTE.DTE))
+        End Using
+        ' A new host reads them back from the project's Globals, as after a restart.
+        Using host As New SampleHost(existing:=folder)
+            Assert.False(VBdocmanNET.Globals.comNonCommented)
+            Assert.Equal("Saved title", VBdocmanNET.Globals.titlePageText)
+            compile(host, host.project(1))
+            Dim output As String = IO.Path.Combine(folder, "Sample", "VBdoc")
+            page(output, "Sample.Geometry.Circle.Grow")
+            Assert.Throws(Of Xunit.Sdk.XunitException)(Function() page(output, "Sample.Helpers.Tools.Reset"))
+            Assert.Throws(Of Xunit.Sdk.XunitException)(Function() page(output, "Sample.Geometry.Circle.Moved"))
+            Assert.Contains("Saved title", host.fileText("Sample/VBdoc/Sample+title.htm"))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub TemplateMacrosAndSplitIntoSeveralFiles()
+        Dim folder As String
+        Using host As New SampleHost()
+            folder = host.folder
+            ' As the settings dialog sets them when a template is chosen from a folder.
+            VBdocmanNET.Globals.templateFolder = IO.Path.Combine(folder, "Templates")
+            VBdocmanNET.Globals.templatePath = VBdocmanNET.Globals.templateFolder & "\macros.vbdt"
+            Settings.saveSettings(CType(host.dte.proxy, EnvDTE.DTE))
+            compile(host, host.project(1))
+        End Using
+        Dim output As String = IO.Path.Combine(folder, "Sample", "VBdoc")
+        Dim pages As New List(Of String)
+        For Each f As String In IO.Directory.GetFiles(output, "topic_*.txt")
+            pages.Add(IO.File.ReadAllText(f))
+        Next
+        Dim grow As String = pages.Find(Function(p) p.Contains("name=Circle.GROW "))
+        Assert.Matches("name=Circle\.GROW id=\d+ counter=1,2\r?\n\[1:factor\]\r?\n", grow)
+        Assert.Contains("no parameters", pages.Find(Function(p) p.Contains("name=Tools.Reset ")))
+        Assert.Contains("[2:b]", pages.Find(Function(p) p.Contains("name=Tools.Add ")))
+        Assert.DoesNotContain("second part", grow)
+        Assert.Equal("second part of Circle.Grow", IO.File.ReadAllText(IO.Path.Combine(output, "Circle.Grow.part")).Trim())
     End Sub
 
     <Fact>

@@ -24,6 +24,8 @@ Namespace Geometry
         ' Grows the circle.
         ' @param factor How many times larger.
         ' @return The new radius.
+        ' @see .Area
+        ' @example Grow(2) doubles the radius.
         Public Function Grow(ByVal factor As Double) As Double
             mRadius = mRadius * factor
             Return mRadius
