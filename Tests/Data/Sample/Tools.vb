@@ -24,7 +24,7 @@ Namespace Helpers
         ''' <example>Multiply(2, 3) gives 6.</example>
         ''' <seealso cref=".Add"/>
         Public Function Multiply(ByVal a As Integer, ByVal b As Integer) As Integer
-            Return a * b
+            Return a * b ' a < b & c
         End Function
 
     End Module
