@@ -13,18 +13,18 @@ Public Class HostFileCodeModel
 
     Private ReadOnly item As HostProjectItem
     Private parsedVersion As Integer = -1
-    Private elements As HostCodeElements
+    Private elements As HostCollection
 
     Public Sub New(ByVal item As HostProjectItem)
         Me.item = item
     End Sub
 
-    Public ReadOnly Property CodeElements() As HostCodeElements
+    Public ReadOnly Property CodeElements() As HostCollection
         Get
             Dim doc As HostDocument = item.Document
             If parsedVersion <> doc.version Then
                 parsedVersion = doc.version
-                elements = New HostCodeElements
+                elements = New HostCollection
                 Dim root As CompilationUnitSyntax = CType(VisualBasicSyntaxTree.ParseText(doc.text).GetRoot(), CompilationUnitSyntax)
                 For Each statement As StatementSyntax In root.Members
                     Dim el As HostCodeElement = HostCodeElement.create(statement, Nothing, item)
@@ -36,39 +36,6 @@ Public Class HostFileCodeModel
     End Property
 End Class
 
-''' <summary>
-''' A list of code elements, 1-based, also found by name.
-''' </summary>
-Public Class HostCodeElements
-    Inherits StandIn
-    Implements IEnumerable
-
-    Private ReadOnly list As New ArrayList
-
-    Friend Sub Add(ByVal element As Object)
-        list.Add(element)
-    End Sub
-
-    Public ReadOnly Property Count() As Integer
-        Get
-            Return list.Count
-        End Get
-    End Property
-
-    Public Function Item(ByVal index As Object) As Object
-        If TypeOf index Is String Then
-            For Each el As HostCodeElement In list
-                If el.Name = CStr(index) Then Return el
-            Next
-            Throw New ArgumentException("No element " & CStr(index))
-        End If
-        Return list(CInt(index) - 1)
-    End Function
-
-    Public Function GetEnumerator() As IEnumerator Implements IEnumerable.GetEnumerator
-        Return list.GetEnumerator()
-    End Function
-End Class
 
 ''' <summary>
 ''' A type as the code model gives it: the name as written, its full .NET name and its kind.
@@ -156,8 +123,8 @@ Public Class HostCodeElement
     Public IsConstant As Boolean
     Public CanOverride As Boolean
     Public Type As HostTypeRef
-    Public ReadOnly Members As New HostCodeElements
-    Public ReadOnly Parameters As New HostCodeElements
+    Public ReadOnly Members As New HostCollection
+    Public ReadOnly Parameters As New HostCollection
     Public Getter As HostCodeElement
     Public Setter As HostCodeElement
     Friend baseNames As New List(Of String)
@@ -183,7 +150,7 @@ Public Class HostCodeElement
         End Get
     End Property
 
-    Public ReadOnly Property Children() As HostCodeElements
+    Public ReadOnly Property Children() As HostCollection
         Get
             If Kind = vsCMElement.vsCMElementFunction Or Kind = vsCMElement.vsCMElementDelegate Then Return Parameters
             Return Members
@@ -223,9 +190,9 @@ Public Class HostCodeElement
         End Get
     End Property
 
-    Public ReadOnly Property Bases() As HostCodeElements
+    Public ReadOnly Property Bases() As HostCollection
         Get
-            Dim result As New HostCodeElements
+            Dim result As New HostCollection
             For Each baseName As String In baseNames
                 Dim found As HostCodeElement = item.ContainingProject.findType(baseName)
                 If found Is Nothing Then
@@ -270,7 +237,7 @@ Public Class HostCodeElement
     ''' <summary>
     ''' The innermost element of the given kind whose span holds the offset, or Nothing.
     ''' </summary>
-    Friend Shared Function findAt(ByVal elements As HostCodeElements, ByVal offset As Integer, ByVal kind As vsCMElement) As HostCodeElement
+    Friend Shared Function findAt(ByVal elements As HostCollection, ByVal offset As Integer, ByVal kind As vsCMElement) As HostCodeElement
         For Each el As HostCodeElement In elements
             If el.startPt Is Nothing OrElse offset < el.startPt.offset OrElse offset > el.endPt.offset Then Continue For
             Dim inner As HostCodeElement = findAt(el.Members, offset, kind)
@@ -462,7 +429,7 @@ Public Class HostCodeElement
         Return f
     End Function
 
-    Private Sub addParameters(ByVal list As ParameterListSyntax, ByVal target As HostCodeElements)
+    Private Sub addParameters(ByVal list As ParameterListSyntax, ByVal target As HostCollection)
         For Each p As ParameterSyntax In list.Parameters
             Dim el As New HostCodeElement
             el.Kind = vsCMElement.vsCMElementParameter

@@ -59,7 +59,7 @@ Public Class HostDTE
         Throw New ArgumentException("No object " & name)
     End Function
 
-    Public ReadOnly Property VBProjects() As HostProjects
+    Public ReadOnly Property VBProjects() As HostCollection
         Get
             Return Solution.Projects
         End Get
@@ -135,7 +135,7 @@ Public Class HostSolution
     Inherits StandIn
 
     Friend fullPath As String
-    Public ReadOnly Projects As New HostProjects
+    Public ReadOnly Projects As New HostCollection
 
     Public ReadOnly Property FullName() As String
         Get
@@ -144,14 +144,18 @@ Public Class HostSolution
     End Property
 End Class
 
-Public Class HostProjects
+
+''' <summary>
+''' A 1-based list of the host's projects, project items or code elements, also found by name.
+''' </summary>
+Public Class HostCollection
     Inherits StandIn
     Implements IEnumerable
 
     Private ReadOnly list As New ArrayList
 
-    Friend Sub add(ByVal project As HostProject)
-        list.Add(project)
+    Friend Sub add(ByVal element As Object)
+        list.Add(element)
     End Sub
 
     Public ReadOnly Property Count() As Integer
@@ -160,8 +164,14 @@ Public Class HostProjects
         End Get
     End Property
 
-    Public Function Item(ByVal index As Object) As HostProject
-        Return CType(list(CInt(index) - 1), HostProject)
+    Public Function Item(ByVal index As Object) As Object
+        If TypeOf index Is String Then
+            For Each element As Object In list
+                If CStr(CallByName(element, "Name", CallType.Get)) = CStr(index) Then Return element
+            Next
+            Throw New ArgumentException("No element " & CStr(index))
+        End If
+        Return list(CInt(index) - 1)
     End Function
 
     Public Function GetEnumerator() As IEnumerator Implements IEnumerable.GetEnumerator
@@ -179,7 +189,7 @@ Public Class HostProject
     Public ReadOnly Name As String
     Public ReadOnly Kind As String = "{F184B08F-C81C-45F6-A57F-5ABD9991F28F}"
     Public ReadOnly DTE As HostDTE
-    Public ReadOnly ProjectItems As New HostProjectItems
+    Public ReadOnly ProjectItems As New HostCollection
     Public ReadOnly Properties As New HostProperties
     Public ReadOnly Globals As HostGlobals
     Private ReadOnly path As String
@@ -251,7 +261,7 @@ Public Class HostProject
         Return Nothing
     End Function
 
-    Private Function findType(ByVal elements As HostCodeElements, ByVal typeName As String) As HostCodeElement
+    Private Function findType(ByVal elements As HostCollection, ByVal typeName As String) As HostCodeElement
         For Each el As HostCodeElement In elements
             If el.IsCodeType AndAlso (el.FullName = typeName Or el.Name = typeName Or el.FullName.EndsWith("." & typeName)) Then Return el
             If el.IsCodeType Or el.Kind = EnvDTE.vsCMElement.vsCMElementNamespace Then
@@ -263,42 +273,13 @@ Public Class HostProject
     End Function
 End Class
 
-Public Class HostProjectItems
-    Inherits StandIn
-    Implements IEnumerable
-
-    Private ReadOnly list As New ArrayList
-
-    Friend Sub add(ByVal item As HostProjectItem)
-        list.Add(item)
-    End Sub
-
-    Public ReadOnly Property Count() As Integer
-        Get
-            Return list.Count
-        End Get
-    End Property
-
-    Public Function Item(ByVal index As Object) As HostProjectItem
-        If TypeOf index Is String Then
-            For Each i As HostProjectItem In list
-                If i.Name = CStr(index) Then Return i
-            Next
-        End If
-        Return CType(list(CInt(index) - 1), HostProjectItem)
-    End Function
-
-    Public Function GetEnumerator() As IEnumerator Implements IEnumerable.GetEnumerator
-        Return list.GetEnumerator()
-    End Function
-End Class
 
 Public Class HostProjectItem
     Inherits StandIn
 
     Friend ReadOnly path As String
     Public ReadOnly ContainingProject As HostProject
-    Public ReadOnly ProjectItems As New HostProjectItems
+    Public ReadOnly ProjectItems As New HostCollection
     Public ReadOnly FileCodeModel As HostFileCodeModel
     Private doc As HostDocument
 
