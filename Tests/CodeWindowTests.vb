@@ -22,7 +22,7 @@ Public Class CodeWindowTests
             VBdocmanNET.Globals.xmlCommentLinePrefix = "''' "
             host.caretAt("Public Function Add(")
             host.click("Add VBdocman Comment")
-            Assert.Contains("        ''' <summary></summary>" & vbLf & "        ''' <param name=""a""></param>" & vbLf & "        ''' <param name=""b""></param>" & vbLf & "        ''' <returns></returns>", host.fileText("Sample/Tools.vb"))
+            Assert.Contains("        ''' <summary></summary>" & vbLf & "        ''' <param name=""a""></param>" & vbLf & "        ''' <param name=""b""></param>" & vbLf & "        ''' <returns></returns>" & vbLf & "        Public Function Add(", host.fileText("Sample/Tools.vb"))
             Dim before As String = host.fileText("Sample/Tools.vb")
             host.document.Selection.moveTo(host.document.text.Length, host.document.text.Length)
             host.click("Add VBdocman Comment")

@@ -60,13 +60,19 @@ Public Class MainForm
                 item = New ToolStripMenuItem(control.Caption, control.Face)
             End If
             item.ToolTipText = control.TooltipText
-            AddHandler item.Click, Sub() dte.click(control)
+            AddHandler item.Click, Sub()
+                                       dte.click(control)
+                                       ' Mono leaves the owner disabled when a modal dialog ends with Hide().
+                                       Enabled = True
+                                   End Sub
             items.Add(item)
         Next
     End Sub
 
     Private Sub showText()
         syncing = True
+        ' Mono's TextBoxBase throws when its text is replaced under a selection.
+        code.Select(code.SelectionStart, 0)
         code.Text = dte.ActiveDocument.text
         syncing = False
         showSelection()
@@ -83,7 +89,8 @@ Public Class MainForm
     Private Sub caretMoved(ByVal sender As Object, ByVal e As EventArgs)
         If syncing Then Exit Sub
         syncing = True
-        dte.ActiveDocument.Selection.moveTo(code.SelectionStart, code.SelectionStart + code.SelectionLength)
+        ' Mono's RichTextBox counts a line break twice in SelectionLength; SelectedText does not.
+        dte.ActiveDocument.Selection.moveTo(code.SelectionStart, code.SelectionStart + code.SelectedText.Length)
         syncing = False
         dte.Events.SelectionEvents.raiseOnChange()
     End Sub
