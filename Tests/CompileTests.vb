@@ -118,4 +118,28 @@ Public Class CompileTests
             Assert.Contains("Adds one.", page(output, "Other.Counter.Increment"))
         End Using
     End Sub
+
+    <Fact>
+    Public Sub CancelDuringTheBuildAbortsIt()
+        Using host As New SampleHost()
+            Dim dlg As ProgressDlg = VBdocmanNET.Globals.mProgressDlg
+            dlg.VBInstance = CType(host.dte.proxy, EnvDTE.DTE)
+            dlg.projectsToCompile = New Collection
+            dlg.projectsToCompile.Add(host.project(1))
+            Try
+                ' Load queues the build; the click queued after it runs at the build's first DoEvents.
+                dlg.Show()
+                dlg.BeginInvoke(New MethodInvoker(AddressOf dlg.CancelButtn.PerformClick))
+                Application.DoEvents()
+                Assert.Equal("Compilation aborted by user", dlg.Text)
+                Assert.False(dlg.ShowButton.Enabled)
+                Dim output As String = IO.Path.Combine(host.folder, "Sample", "VBdoc")
+                Assert.False(IO.Directory.Exists(output) AndAlso IO.Directory.GetFiles(output, "topic_*.htm").Length > 0)
+                dlg.OKButton.PerformClick()
+                Assert.True(dlg.IsDisposed)
+            Finally
+                VBdocmanNET.Globals.mProgressDlg = New ProgressDlg
+            End Try
+        End Using
+    End Sub
 End Class

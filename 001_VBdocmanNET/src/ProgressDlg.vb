@@ -10,8 +10,8 @@ Public Class ProgressDlg
 
     Dim closedByButton As Boolean = False
     ''' <summary>
-    ''' Stays -1 until the constructor measures the layout, so Resize events raised during
-    ''' InitializeComponent move nothing.
+    ''' Stays -1 until Load measures the layout, so Resize events raised before then, during
+    ''' InitializeComponent and the form's scaling, move nothing.
     ''' </summary>
     Dim closeBtnXOffset As Integer = -1
     Dim cancelBtnXOffset As Integer
@@ -26,18 +26,6 @@ Public Class ProgressDlg
     Public Sub New()
         MyBase.New()
         InitializeComponent()
-        ' Records each control's distance from the right or bottom edge so Resize can keep it
-        ' there. For example, a width of 450 with Left at 352 gives 98, and widening to 550 moves
-        ' the button to 452.
-        closeBtnXOffset = Me.Width - OKButton.Left
-        cancelBtnXOffset = Me.Width - CancelButtn.Left
-        animationXOffset = Me.Width - PictureBox1.Left
-        showBtnXOffset = Me.Width - ShowButton.Left
-        showBtnYOffset = Me.Height - ShowButton.Top
-        ' The text box stretches instead of moving, so its width and height margins are stored
-        ' rather than its position.
-        textXOffset = Me.Width - Text1.Width
-        textYOffset = Me.Height - Text1.Height
     End Sub
 
     Public Sub startCompile()
@@ -189,6 +177,18 @@ Public Class ProgressDlg
     Private Sub ProgressDlg_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
         Try
             Me.HelpProvider1.HelpNamespace = Globals.helpFile
+            ' Records each control's distance from the right or bottom edge so Resize can keep it
+            ' there. For example, a width of 450 with Left at 352 gives 98, and widening to 550 moves
+            ' the button to 452.
+            closeBtnXOffset = Me.Width - OKButton.Left
+            cancelBtnXOffset = Me.Width - CancelButtn.Left
+            animationXOffset = Me.Width - PictureBox1.Left
+            showBtnXOffset = Me.Width - ShowButton.Left
+            showBtnYOffset = Me.Height - ShowButton.Top
+            ' The text box stretches instead of moving, so its width and height margins are stored
+            ' rather than its position.
+            textXOffset = Me.Width - Text1.Width
+            textYOffset = Me.Height - Text1.Height
             ' Defers the build until Load has finished, so the window is shown before startCompile
             ' runs on the UI thread.
             BeginInvoke(New startCompileDelegate(AddressOf startCompile))

@@ -15,6 +15,8 @@ Public Class HostDocument
     Private ReadOnly path As String
     Private ReadOnly newline As String
     Private ReadOnly points As New List(Of WeakReference)
+    Private starts As List(Of Integer)
+    Private startsVersion As Integer = -1
     Friend ReadOnly item As HostProjectItem
     Public ReadOnly Selection As HostSelection
 
@@ -72,14 +74,24 @@ Public Class HostDocument
         RaiseEvent Changed()
     End Sub
 
+    ''' <summary>
+    ''' The offsets at which the lines begin, counted again after an edit.
+    ''' </summary>
+    Private Function lineStarts() As List(Of Integer)
+        If startsVersion <> version Then
+            starts = New List(Of Integer) From {0}
+            For i As Integer = 0 To text.Length - 1
+                If text(i) = vbLf Then starts.Add(i + 1)
+            Next
+            startsVersion = version
+        End If
+        Return starts
+    End Function
+
     Friend Function lineStart(ByVal line As Integer) As Integer
-        Dim offset As Integer = 0
-        For i As Integer = 2 To line
-            Dim n As Integer = text.IndexOf(vbLf, offset)
-            If n < 0 Then Return text.Length
-            offset = n + 1
-        Next
-        Return offset
+        Dim s As List(Of Integer) = lineStarts()
+        If line > s.Count Then Return text.Length
+        Return s(Math.Max(1, line) - 1)
     End Function
 
     Friend Function lineEnd(ByVal offset As Integer) As Integer
@@ -88,11 +100,8 @@ Public Class HostDocument
     End Function
 
     Friend Function lineOf(ByVal offset As Integer) As Integer
-        Dim line As Integer = 1
-        For i As Integer = 0 To Math.Min(offset, text.Length) - 1
-            If text(i) = vbLf Then line += 1
-        Next
-        Return line
+        Dim i As Integer = lineStarts().BinarySearch(Math.Max(0, Math.Min(offset, text.Length)))
+        Return If(i >= 0, i + 1, Not i)
     End Function
 
     ''' <summary>
