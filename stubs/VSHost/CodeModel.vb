@@ -388,7 +388,7 @@ Public Class HostCodeElement
             el.CanOverride = modifiers.Any(SyntaxKind.OverridableKeyword) Or modifiers.Any(SyntaxKind.OverridesKeyword) Or modifiers.Any(SyntaxKind.MustOverrideKeyword)
         End If
         el.setSpan(node, item)
-        If Not params Is Nothing Then el.addParameters(params, el.Parameters)
+        If Not params Is Nothing Then el.addParameters(params)
         If Not children Is Nothing Then
             For Each child As StatementSyntax In children
                 Dim c As HostCodeElement = create(child, el, item)
@@ -412,7 +412,7 @@ Public Class HostCodeElement
         f.Access = Access
         f.Type = Type
         f.setSpan(node, item)
-        If Not params Is Nothing Then f.addParameters(params, f.Parameters)
+        If Not params Is Nothing Then f.addParameters(params)
         If kind = vsCMFunction.vsCMFunctionPropertySet Then
             If valueParams Is Nothing OrElse valueParams.Parameters.Count = 0 Then
                 Dim v As New HostCodeElement
@@ -423,13 +423,13 @@ Public Class HostCodeElement
                 v.containerElement = f
                 f.Parameters.Add(v)
             Else
-                f.addParameters(valueParams, f.Parameters)
+                f.addParameters(valueParams)
             End If
         End If
         Return f
     End Function
 
-    Private Sub addParameters(ByVal list As ParameterListSyntax, ByVal target As HostCollection)
+    Private Sub addParameters(ByVal list As ParameterListSyntax)
         For Each p As ParameterSyntax In list.Parameters
             Dim el As New HostCodeElement
             el.Kind = vsCMElement.vsCMElementParameter
@@ -442,7 +442,7 @@ Public Class HostCodeElement
             Next
             el.Type = HostTypeRef.create(If(p.AsClause Is Nothing, Nothing, p.AsClause.Type), ranks, item.ContainingProject)
             el.setSpan(p, item)
-            target.Add(el)
+            Parameters.Add(el)
         Next
     End Sub
 
