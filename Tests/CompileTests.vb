@@ -5,13 +5,21 @@ Imports VBdocmanNET
 ''' </summary>
 Public Class CompileTests
 
-    Private Shared Sub compile(ByVal host As SampleHost, ByVal ParamArray projects() As EnvDTE.Project)
-        VBdocmanNET.Globals.mProgressDlg.VBInstance = CType(host.dte.proxy, EnvDTE.DTE)
-        VBdocmanNET.Globals.mProgressDlg.projectsToCompile = New Collection
+    ''' <summary>
+    ''' The progress dialog set up for the projects, as the settings dialog's compile buttons leave it.
+    ''' </summary>
+    Private Shared Function prepare(ByVal host As SampleHost, ByVal ParamArray projects() As EnvDTE.Project) As ProgressDlg
+        Dim dlg As ProgressDlg = VBdocmanNET.Globals.mProgressDlg
+        dlg.VBInstance = CType(host.dte.proxy, EnvDTE.DTE)
+        dlg.projectsToCompile = New Collection
         For Each p As EnvDTE.Project In projects
-            VBdocmanNET.Globals.mProgressDlg.projectsToCompile.Add(p)
+            dlg.projectsToCompile.Add(p)
         Next
-        VBdocmanNET.Globals.mProgressDlg.startCompile()
+        Return dlg
+    End Function
+
+    Private Shared Sub compile(ByVal host As SampleHost, ByVal ParamArray projects() As EnvDTE.Project)
+        prepare(host, projects).startCompile()
     End Sub
 
     ''' <summary>
@@ -122,10 +130,7 @@ Public Class CompileTests
     <Fact>
     Public Sub CancelDuringTheBuildAbortsIt()
         Using host As New SampleHost()
-            Dim dlg As ProgressDlg = VBdocmanNET.Globals.mProgressDlg
-            dlg.VBInstance = CType(host.dte.proxy, EnvDTE.DTE)
-            dlg.projectsToCompile = New Collection
-            dlg.projectsToCompile.Add(host.project(1))
+            Dim dlg As ProgressDlg = prepare(host, host.project(1))
             Try
                 ' Load queues the build; the click queued after it runs at the build's first DoEvents.
                 dlg.Show()
