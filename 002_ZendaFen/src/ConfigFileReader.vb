@@ -144,11 +144,11 @@ Friend Class ConfigFileReader
     Public Function getNamespace() As HelpNamespace
         Dim hnamespace As HelpNamespace = Nothing
         Try
+            ' Rewinds like the other readers, so it can follow them on the same open file.
+            fs.Seek(0, IO.SeekOrigin.Begin)
             Dim xmlR As New System.Xml.XmlTextReader(fs)
             xmlR.XmlResolver = Nothing
             xmlR.WhitespaceHandling = WhitespaceHandling.None
-            ' There is no seek to the start here, unlike the other readers, so this relies on the
-            ' stream still being at the beginning.
             xmlR.Read()
             ' Returns Nothing when there is no namespace element or reading fails.
             If Not setReaderToNextTag(xmlR, "namespace") Then Exit Function

@@ -40,6 +40,8 @@ Public Class ConfigWriter
             Dim vint() As Byte = BitConverter.GetBytes(number)
             strm.Write(vint, 0, 4)
         Catch ex As Exception
+            ' The caller's write of the whole record fails with it.
+            Throw
         End Try
     End Sub
 
@@ -60,6 +62,7 @@ Public Class ConfigWriter
             writeInteger(vlen)
             strm.Write(vb, 0, vlen)
         Catch ex As Exception
+            Throw
         End Try
     End Sub
 
@@ -94,9 +97,11 @@ Public Class ConfigWriter
             ByVal filePath As String)
 
         Try
-            ' Overwrites any earlier backup. A failed copy raises no error.
+            ' Overwrites any earlier backup. A failed copy raises no error, but removes the older
+            ' backup, so nothing is rebuilt or restored from a stale copy.
             System.IO.File.Copy(filePath, getBackupFileName(filePath), True)
         Catch ex As Exception
+            deleteBackupFile(filePath)
         End Try
     End Sub
 
@@ -151,6 +156,8 @@ Public Class ConfigWriter
         Dim fs As System.IO.FileStream
         Dim vb As Byte()
         Dim vl As Long
+        ' The range locked below; the file shrinks, so the unlock must name the same range.
+        Dim lockedLength As Long
         Try
             rete = -1 ' failure
             ' our stream
@@ -160,7 +167,8 @@ Public Class ConfigWriter
             ' lock the original file
             Try
                 ' A failed lock is ignored and the rewrite goes ahead.
-                stream.Lock(0, stream.Length)
+                lockedLength = stream.Length
+                stream.Lock(0, lockedLength)
             Catch ex As Exception
             End Try
             ' erase the original file
@@ -176,7 +184,7 @@ Public Class ConfigWriter
                     ' oops
                     Try
                         fs.Close()
-                        stream.Unlock(0, stream.Length)
+                        stream.Unlock(0, lockedLength)
                     Catch ex As Exception
                     End Try
                     restoreFromBackupFile(fpath)
@@ -192,7 +200,7 @@ Public Class ConfigWriter
                     ' oops
                     Try
                         fs.Close()
-                        stream.Unlock(0, stream.Length)
+                        stream.Unlock(0, lockedLength)
                     Catch ex As Exception
                     End Try
                     restoreFromBackupFile(fpath)
@@ -203,7 +211,7 @@ Public Class ConfigWriter
             ' close the backup file
             Try
                 fs.Close()
-                stream.Unlock(0, stream.Length)
+                stream.Unlock(0, lockedLength)
             Catch ex As Exception
             End Try
 
@@ -211,7 +219,7 @@ Public Class ConfigWriter
         Catch ex As Exception
             Try
                 fs.Close()
-                stream.Unlock(0, stream.Length)
+                stream.Unlock(0, lockedLength)
             Catch
             End Try
             ' This path also covers a backup that could not be opened. In that case the Close call

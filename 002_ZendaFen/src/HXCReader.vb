@@ -86,6 +86,8 @@ Friend Class HXCReader
             res = vt
         Catch ex As Exception
         End Try
+        ' The file is read once, so it is let go here.
+        fs.Close()
         getTOC = res
     End Function
 #End Region

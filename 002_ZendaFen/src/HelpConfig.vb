@@ -93,8 +93,8 @@ Friend Class HXNWriter
         Dim hxnFile As String = ""
 
         Try
-            ' Returns 1 when no matching plug-in exists and -1 when the file cannot be parsed.
-            ' Otherwise it returns the result of removeByteBlock.
+            ' Returns 1 when no matching plug-in exists and -1 when the file cannot be parsed or an
+            ' error occurs. Otherwise it returns the result of removeByteBlock.
             removePluginFromHXN = 1 'default if no remove is performed
             hxnFile = stream.Name
             backupFile(hxnFile)
@@ -120,14 +120,16 @@ Friend Class HXNWriter
 
 
         Catch ex As Exception
+            removePluginFromHXN = -1
             Try
                 strmRead.Close()
             Catch ex1 As Exception
             End Try
 
         End Try
-        ' Runs on every path, including after an exception.
-        deleteBackupFile(hxnFile)
+        ' After a failure the backup stays for the caller, which restores the file from it once
+        ' its stream is closed.
+        If removePluginFromHXN <> -1 Then deleteBackupFile(hxnFile)
     End Function
 
     Public Shared Function removePlugin(ByVal nestedNamespace As String, ByVal parentNamespace As String, ByVal helpConfigFolder As String) As Integer
@@ -211,7 +213,8 @@ Friend Class HXNWriter
             stream.Seek(0, SeekOrigin.End)
             backupFile(stream.Name)
             addPlugin = writePlugin(plugin)
-            deleteBackupFile(stream.Name)
+            ' A record cut short is undone by the caller's restore, so the backup stays then.
+            If addPlugin <> -1 Then deleteBackupFile(stream.Name)
 
         Catch ex As Exception
             restoreFromBackupFile(stream.Name)
@@ -655,7 +658,7 @@ Friend Class HXLWriter
 
             Dim ns As HelpNamespace
             For Each ns In namespaces
-                writeNamespace(ns)
+                If writeNamespace(ns) = -1 Then Exit Function
             Next
 
             writeAllNamespaces = 0
@@ -668,8 +671,8 @@ Friend Class HXLWriter
         Dim strmRead As FileStream
 
         Try
-            ' Returns 1 if the namespace is not listed. Otherwise it returns the result of
-            ' removeByteBlock.
+            ' Returns 1 if the namespace is not listed and -1 on an error. Otherwise it returns the
+            ' result of removeByteBlock.
             removeNamespaceFromHXL = 1 'default if no remove is performed
             hxlFile = stream.Name
             backupFile(hxlFile)
@@ -686,6 +689,7 @@ Friend Class HXLWriter
             removeNamespaceFromHXL = removeByteBlock(ns.originalStreamPosition, ns.originalLength)
 
         Catch ex As Exception
+            removeNamespaceFromHXL = -1
             Try
                 strmRead.Close()
             Catch ex1 As Exception
@@ -710,9 +714,11 @@ Friend Class HXLWriter
             ns.hxcPath = hxcPath
             ns.description = description
 
-            stream.Seek(0, SeekOrigin.End)
+            Dim recordStart As Long = stream.Seek(0, SeekOrigin.End)
             backupFile(stream.Name)
             addNamespace = writeNamespace(ns)
+            ' The caller keeps the file open, so a record cut short is taken off here.
+            If addNamespace = -1 Then stream.SetLength(recordStart)
             deleteBackupFile(stream.Name)
         Catch ex As Exception
             restoreFromBackupFile(stream.Name)

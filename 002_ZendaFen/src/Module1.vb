@@ -73,6 +73,8 @@ Module Module1
         If command IsNot Nothing Then
             Select Case command
                 Case "help"
+                    ' With only -d or -e there is no usage to show; the dynamic help step runs.
+                    If command2 IsNot Nothing Then Exit Select
                     showHelp()
                     log.close()
                     Return 0
@@ -268,10 +270,8 @@ Module Module1
                     If Left(logFile, 1) = """" And Right(logFile, 1) = """" Then
                         logFile = Mid(logFile, 2, Len(logFile) - 2)
                     End If
-                    configFile = Path.Combine(exeFolder, configFile)
-                    If File.Exists(configFile) = False Then
-                        configFile = Nothing
-                    End If
+                    ' The log file need not exist yet; the Logger creates it.
+                    logFile = Path.Combine(exeFolder, logFile)
                 ElseIf c = "-d" Then
                     dynHelpFile = Mid(arg, 3)
                     If Left(dynHelpFile, 1) = """" And Right(dynHelpFile, 1) = """" Then
@@ -346,6 +346,7 @@ Module Module1
             Dim retCode As Integer = hxlWriter.addNamespace(ns.namespaceName, ns.hxcPath, ns.description)
             If retCode = -1 Then
                 If quiet = False Then log.WriteLine("Cannot register namespace " + ns.namespaceName + " in help system.")
+                dst.Close()
                 Return returnCode
             End If
             dst.Close()
@@ -413,6 +414,7 @@ Module Module1
             Dim retCode As Integer = hxlWriter.removeNamespaceFromHXL(ns.namespaceName)
             If retCode = -1 Then
                 If quiet = False Then log.WriteLine("Cannot unregister namespace " + ns.namespaceName + " from help system.")
+                dst.Close()
                 Return returnCode
             End If
             dst.Close()
