@@ -63,6 +63,14 @@ Public Class CodeWindowTests
             Assert.Matches("'\*\*\n        ' Grows the circle\.\n        '@rem +Edited remark\.\n        '@param +factor How many times larger\.\n        '@return +The new radius\.\n", text)
             Assert.Single(System.Text.RegularExpressions.Regex.Matches(text, "Grows the circle"))
         End Using
+        ' An ordinary comment above a member is no doc comment and stays.
+        Using host As New SampleHost(file:="Sample/Links.vb")
+            Dim editor As CommentEditor = openEditor(host, "Public Sub Noted()")
+            editor.SummaryText.Text = "Noted."
+            leave(editor.SummaryText)
+            editor.OKButton.PerformClick()
+            Assert.Matches("' An ordinary note\.\n        '\*\*\n        'Noted\.\n", host.fileText("Sample/Links.vb"))
+        End Using
     End Sub
 
     <Fact>
@@ -85,6 +93,24 @@ Public Class CodeWindowTests
             leave(editor.SummaryText)
             editor.CancelBtn.PerformClick()
             Assert.Equal(before, host.fileText("Sample/Shapes.vb"))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub ReferenceDialogSelectsTheDefaultMemberOrNone()
+        Using host As New SampleHost()
+            For Each reference As String In {"Sample.Geometry.Circle.Grow", "Sample.Geometry.NoSuchMember"}
+                Dim dlg As New ReferenceSelectDlg
+                dlg.VBInstance = CType(host.dte.proxy, EnvDTE.DTE)
+                dlg.selected = reference
+                dlg.initMember()
+                dlg.Show()
+                ' The tree is filled and the default chosen when the dialog becomes active.
+                GetType(Form).GetMethod("OnActivated", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(dlg, New Object() {EventArgs.Empty})
+                dlg.cmdOK.PerformClick()
+                Assert.Equal(If(reference.EndsWith("Grow"), reference & "(System.Double)", ""), dlg.selected)
+                Assert.False(dlg.Visible)
+            Next
         End Using
     End Sub
 

@@ -36,6 +36,8 @@ Public Class CompileTests
     <Fact>
     Public Sub ProjectCompileWritesPagesFromTheComments()
         Using host As New SampleHost()
+            VBdocmanNET.Globals.comInterface = True
+            Settings.saveSettings(CType(host.dte.proxy, EnvDTE.DTE))
             compile(host, host.project(1))
             Dim output As String = IO.Path.Combine(host.folder, "Sample", "VBdoc")
             For Each name As String In {"Sample.hhp", "Sample.hhc", "Sample.hhk", "Sample+title.htm"}
@@ -50,6 +52,11 @@ Public Class CompileTests
             Assert.Contains("The radius of the circle.", page(output, "Sample.Geometry.Circle.Radius"))
             Assert.Contains("Circles are round.", page(output, "Sample.Geometry.Circle"))
             Assert.Contains("Project: Sample", VBdocmanNET.Globals.log)
+            ' Inherited past a framework interface's member, from the overridden one.
+            Assert.Contains("Closes the base.", page(output, "Sample.Links.Runner.Close"))
+            ' Two 'same' references naming each other end the walk.
+            page(output, "Sample.Links.Runner.Ping")
+            Assert.False(VBdocmanNET.Globals.store.interfaces("Sample.Geometry.IShape").isSubclassOf("Sample.Geometry.Circle"))
         End Using
     End Sub
 
@@ -110,8 +117,18 @@ Public Class CompileTests
         Assert.Matches("name=Circle\.GROW id=\d+ counter=1,2\r?\n\[1:factor\]\r?\n", grow)
         Assert.Contains("no parameters", pages.Find(Function(p) p.Contains("name=Tools.Reset ")))
         Assert.Contains("[2:b]", pages.Find(Function(p) p.Contains("name=Tools.Add ")))
+        Assert.Contains("see=notes.htm|notes.htm", pages.Find(Function(p) p.Contains("name=Runner.Linked ")))
         Assert.DoesNotContain("second part", grow)
         Assert.Equal("second part of Circle.Grow", IO.File.ReadAllText(IO.Path.Combine(output, "Circle.Grow.part")).Trim())
+    End Sub
+
+    <Fact>
+    Public Sub BlocksWithoutTheirEndTagDropTheRestOfTheTemplate()
+        For Each header As String In {"$IFNOTEMPTY$ $OUTPUT-PATH$", "$DOLIST$ $SEE-LINK-LIST$"}
+            Dim file As String = IO.Path.Combine(TestHome.init(), Guid.NewGuid().ToString("N") & ".vbdt")
+            IO.File.WriteAllText(file, "$vbdoc-description$" & vbLf & "Kept" & vbLf & header & vbLf & "dropped" & vbLf & "$end-vbdoc-description$" & vbLf)
+            Assert.Equal("Kept ", New Template().getTemplateDescription(file))
+        Next
     End Sub
 
     <Fact>

@@ -1936,6 +1936,8 @@ Public Class CodeStore
                 wr.flag = 1
                 Exit Sub
             End If
+            ' Members on the way are kept, so a reference back to one of them ends the walk.
+            chain.Add(wr, id)
 
             ' The link is made absolute relative to this member before it is looked up in members.
             sameLink = Link.canonizeLink(wr, sameLink)

@@ -196,6 +196,14 @@ lastLine:
 				cT = commentStyle.xmlComment
 			End If
 			
+			' Plain quote lines above the first line with the XML prefix are no part of the doc
+			' comment, as getComment reads it, so they stay.
+			If cT = commentStyle.xmlComment Then
+				While c <= end1 AndAlso Left(LTrimAlsoTabs(Trim(getLine(c, ep))), Len(xmlCommentLinePrefix)) <> xmlCommentLinePrefix
+					c = c + 1
+				End While
+			End If
+			
 			If c <= end1 Then
 				removeEP = ep.CreateEditPoint
 				removeEP.MoveToLineAndOffset(c, 1)
@@ -228,6 +236,7 @@ lastLine:
 	Public Shared Function getModuleComment(ByVal cmo As EnvDTE.CodeElement) As Microsoft.VisualBasic.Collection
 		
 		Dim cmt As New Collection
+		lastCommentType = commentStyle.noneComment
 		
 		Try
 			Dim ep As EnvDTE.EditPoint = cmo.StartPoint.CreateEditPoint

@@ -461,6 +461,7 @@ Public Class CommentEditor
         Try
             apply()
         Catch ex As Exception
+            MsgBox(ex.Message, vbOKOnly Or vbExclamation, "Error while writing the comment")
         End Try
     End Sub
 
@@ -470,6 +471,7 @@ Public Class CommentEditor
             ' The dialog closes only if apply succeeds. After an exception it stays open.
             Me.Close()
         Catch ex As Exception
+            MsgBox(ex.Message, vbOKOnly Or vbExclamation, "Error while writing the comment")
         End Try
     End Sub
 
@@ -989,6 +991,7 @@ Public Class CommentEditor
 
             d.ShowDialog()
             col = d.result
+            d.Dispose()
 
             For Each i In col
                 x = CType(i, ListItem)

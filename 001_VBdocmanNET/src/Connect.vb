@@ -110,16 +110,16 @@ Public Class Connect
     Public Sub OnDisconnection(ByVal RemoveMode As Extensibility.ext_DisconnectMode, ByRef custom As System.Array) Implements Extensibility.IDTExtensibility2.OnDisconnection
         Dim ex As Exception
 
-        ' All deletes share one Try, so if a button was never created or one Delete fails, the
-        ' buttons after it stay on their bars.
+        ' All deletes share one Try, so if one Delete fails, the buttons after it stay on their
+        ' bars. A button that was never created is passed over.
         Try
             'time to remove the buttons now
 
-            Me.mcbMenuCommandButton.Delete()
-            Me.mcbCodeWindowCommandButton.Delete()
-            Me.mcbCodeWindowEditorCommandButton.Delete()
-            Me.mcbCodeWindowCopyCommandButton.Delete()
-            Me.mcbToolCommandButton.Delete()
+            If Not Me.mcbMenuCommandButton Is Nothing Then Me.mcbMenuCommandButton.Delete()
+            If Not Me.mcbCodeWindowCommandButton Is Nothing Then Me.mcbCodeWindowCommandButton.Delete()
+            If Not Me.mcbCodeWindowEditorCommandButton Is Nothing Then Me.mcbCodeWindowEditorCommandButton.Delete()
+            If Not Me.mcbCodeWindowCopyCommandButton Is Nothing Then Me.mcbCodeWindowCopyCommandButton.Delete()
+            If Not Me.mcbToolCommandButton Is Nothing Then Me.mcbToolCommandButton.Delete()
         Catch ex
             ex = Nothing
         End Try

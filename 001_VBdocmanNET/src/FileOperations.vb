@@ -73,6 +73,8 @@ Module FileOperations
                 sw.Close()
                 errCode = 0
             Catch ex As Exception
+                ' The file is let go first, so a retry can open it again.
+                Try : sw.Close() : Catch : End Try
                 ' Silent mode never prompts. Any failure falls to Case Else and returns 2.
                 If silent Then
                     resCode = 3
@@ -125,6 +127,7 @@ Module FileOperations
                 sw.Close()
                 errCode = 0
             Catch ex As Exception
+                Try : sw.Close() : Catch : End Try
                 If silent Then
                     resCode = 3
                 Else

@@ -58,6 +58,8 @@ Module FolderBrowser
         iFlags = GetFlags()
         ' The dialog is shown with an empty title.
         Dim f As Shell32.Folder = shell.BrowseForFolder(hWndOwner, "", iFlags)
+        ' Cancel gives no folder, and then an empty path.
+        If f Is Nothing Then Return ""
         Return f.Items.Item.Path
     End Function
 

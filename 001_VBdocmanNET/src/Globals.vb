@@ -171,7 +171,7 @@ Module Globals
                     ' With no closing quote, scanning resumes just after the opening quote, so the
                     ' rest is searched as code.
                     If i = 0 Then
-                        i = tmp + 1
+                        i = tmp
                     End If
                 End If
                 i += 1

@@ -273,7 +273,7 @@ End_Renamed:
                 fullname = ""
                 fullname = targetWrapper.fullName
             Catch e As Exception
-                If Left(name, 1) = """" Then 'file item?
+                If file <> "" Then 'file item?
                     fullname = name
                 Else : fullname = ""
                 End If
@@ -287,7 +287,7 @@ End_Renamed:
                 location = ""
                 location = targetWrapper.encodedLink
             Catch e As Exception
-                If Left(name, 1) = """" Then 'file item?
+                If file <> "" Then 'file item?
                     location = name
                 Else : location = ""
                 End If
@@ -389,13 +389,19 @@ End_Renamed:
             getClone.compiledWrapper = compiledWrapper
             getClone.constant = constant
             getClone.constantValue = constantValue
+            getClone.dontAutoGenerateLabelIfEmpty = dontAutoGenerateLabelIfEmpty
             getClone.first = first
             ' The computed label is copied, so a label generated from name becomes an explicit
             ' label in the clone.
             getClone.label = label
             getClone.last = last
-            ' The resolved name, not the raw mname, is stored in the clone.
-            getClone.name = name
+            ' The resolved name, not the raw mname, is stored in the clone. A file entry keeps its
+            ' leading quote, which name drops.
+            If file <> "" Then
+                getClone.name = """" & name
+            Else
+                getClone.name = name
+            End If
             getClone.number = number
             getClone.parameter = parameter
             Globals.warnDeadLink = warnDead

@@ -128,7 +128,8 @@ Public Class Parameter
         If index <> 0 Then
             mvaraByVal = True
         Else
-            mvaraByVal = False
+            ' Without a keyword the parameter is passed by value, as the language does.
+            mvaraByVal = findTokenNotInQuote(paramDeclaration, "ByRef ", 1) = 0
         End If
         mvaraType = param.Type.AsFullName
         mvaraType = mvaraType & Wrapper.getArrayParentheses(param, "(", ")")
@@ -249,9 +250,9 @@ Public Class Parameter
             mvaraByVal = True
             isByValPass = True
         Else
-            ' With no ByVal keyword, including the case with no keyword at all, mvaraByVal ends
-            ' False here.
-            mvaraByVal = False
+            ' Only ByRef, found above, passes by reference; with no keyword at all the language
+            ' passes by value.
+            mvaraByVal = Not isByValPass
         End If
 
         index = findTokenNotInQuote(line, "Optional ", 1)

@@ -91,6 +91,7 @@ Public Class ProgressDlg
             Me.CancelButtn.Enabled = False
             Me.StatusBar1.Text = ""
             Beep()
+            MsgBox(ex.Message, vbOKOnly Or vbExclamation, "Error while compiling")
             Settings.getSettings(VBInstance)
             ' After any error the dialog closes itself.
             Me.Close()

@@ -359,14 +359,16 @@ Public Class ReferenceSelectDlg
                 End While
 
                 ' The final match compares the full canonical link s1, not the last segment, so
-                ' overloads with the same name are told apart.
+                ' overloads with the same name are told apart. Without a match no node is
+                ' selected, and the tree is not focused, which would select its first node.
+                TreeView1.SelectedNode = Nothing
                 For Each md In col
                     If Link.getLinkFromWrapper(CType(md.Tag, Wrapper)) = s1 Then
+                        TreeView1.SelectedNode = md
+                        TreeView1.Select()
                         Exit For
                     End If
                 Next
-                TreeView1.SelectedNode = md
-                TreeView1.Select()
             End If
 
         Catch ex As Exception
@@ -408,8 +410,9 @@ Public Class ReferenceSelectDlg
         Try
             selected = ""
             If RadioButton1.Checked Then
-                ' A disabled panel closes the dialog with selected left empty.
-                If Not Panel1.Enabled Then
+                ' A disabled panel, or no member chosen, closes the dialog with selected left
+                ' empty.
+                If Not Panel1.Enabled Or TreeView1.SelectedNode Is Nothing Then
                     Me.Close()
                     Exit Sub
                 End If

@@ -50,7 +50,7 @@ Public Class Sdeclare
         End Get
     End Property
 
-    Friend ReadOnly Property realMember() As EnvDTE.CodeFunction
+    Friend ReadOnly Property realMember() As Object
         Get
             'Needed because of cast errors that occur in some cases
             Try

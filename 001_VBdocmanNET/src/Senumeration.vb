@@ -3,12 +3,13 @@
 ''' </summary>
 Public Class Senumeration
     Inherits Wrapper
-    Friend ReadOnly Property realMember() As EnvDTE.CodeEnum
+    Friend ReadOnly Property realMember() As Object
         Get
             Try
                 realMember = CType(member, EnvDTE.CodeEnum)
             Catch e As Exception
-                realMember = CType(member, EnvDTE.CodeEnum)
+                ' Where the cast fails, the member is used late-bound.
+                realMember = member
             End Try
         End Get
     End Property

@@ -147,16 +147,16 @@ Public Class Sevent
                 If sp IsNot Nothing Then
                     getInheritedComment = sp.comment
                     If getInheritedComment Is Nothing _
-                    Or getInheritedComment.Count = 0 Then getInheritedComment = sp.getInheritedComment()
+                    OrElse getInheritedComment.Count = 0 Then getInheritedComment = sp.getInheritedComment()
                     If Not getInheritedComment Is Nothing _
-                    And getInheritedComment.Count > 0 Then Exit Function
+                    AndAlso getInheritedComment.Count > 0 Then Exit Function
                 End If
             Next
             sp = CType(getOverridenMember(), Sevent)
             If sp IsNot Nothing Then
                 getInheritedComment = sp.comment
                 If getInheritedComment Is Nothing _
-                Or getInheritedComment.Count = 0 Then getInheritedComment = sp.getInheritedComment()
+                OrElse getInheritedComment.Count = 0 Then getInheritedComment = sp.getInheritedComment()
             End If
         Catch e As Exception
         End Try

@@ -97,19 +97,19 @@ Public Class Sinterface
     Public Overrides Function isSubclassOf(ByVal superclass As String) As Boolean
         ' Walks the first-base chain one level per recursive call.
         isSubclassOf = False
-        ' In hierarchical levels above the first one, we must check
-        ' intermediate entities to reach the superclass:
-        If baseFullName = superclass Then
-            isSubclassOf = True
-        Else
-            ' The walk ends at a level without a base: the failing call is caught and the result
-            ' stays False.
-            Try
+        ' The walk ends at a level without a base: the failing call is caught and the result
+        ' stays False.
+        Try
+            ' In hierarchical levels above the first one, we must check
+            ' intermediate entities to reach the superclass:
+            If baseFullName = superclass Then
+                isSubclassOf = True
+            Else
                 Dim baseInterface As Sinterface = findOrCreateSuperClassWrapper()
                 isSubclassOf = baseInterface.isSubclassOf(superclass)
-            Catch e As Exception
-            End Try
-        End If
+            End If
+        Catch e As Exception
+        End Try
     End Function
 
     Private cachedSuperClassWrapper As Wrapper = Nothing

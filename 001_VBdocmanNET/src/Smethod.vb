@@ -272,10 +272,10 @@ xit:
                 Dim par As Smethod = CType(tmp2, Smethod)
                 If Not par Is Nothing Then
                     getInheritedComment = par.comment
-                    If getInheritedComment Is Nothing Or getInheritedComment.Count = 0 Then
+                    If getInheritedComment Is Nothing OrElse getInheritedComment.Count = 0 Then
                         getInheritedComment = par.getInheritedComment
                     End If
-                    If Not getInheritedComment Is Nothing And getInheritedComment.Count > 0 Then
+                    If Not getInheritedComment Is Nothing AndAlso getInheritedComment.Count > 0 Then
                         GoTo xit
                     End If
                 End If
@@ -284,7 +284,7 @@ xit:
             Dim tmp As Smethod = CType(getOverridenMember(), Smethod)
             If Not tmp Is Nothing Then
                 getInheritedComment = tmp.comment
-                If getInheritedComment Is Nothing Or getInheritedComment.Count = 0 Then
+                If getInheritedComment Is Nothing OrElse getInheritedComment.Count = 0 Then
                     getInheritedComment = tmp.getInheritedComment
                 End If
             End If

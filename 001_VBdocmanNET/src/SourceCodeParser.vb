@@ -19,6 +19,8 @@ Public Class SourceCodeParser
             Dim method As Wrapper
             For Each part As String In parts
                 Dim params As String = ""
+                ' Each part is looked up afresh; a miss must not keep the previous part's member.
+                method = Nothing
                 Try
                     ' The parameter list is appended so that an overloaded member resolves to the
                     ' matching signature.
@@ -38,7 +40,8 @@ Public Class SourceCodeParser
                     ' Fallback: split "Interface.Member" at the last dot and search the member on
                     ' the interface's base chain.
                     pos = InStrRev(part, ".")
-                    If pos > 0 Then
+                    ' An interface not in the store, such as one of the framework's, is not searched.
+                    If pos > 0 AndAlso store.interfaces.Contains(Left(part, pos - 1)) Then
                         Dim MemberName As String = Mid(part, pos + 1)
                         Dim intf As Sinterface = store.interfaces(Left(part, pos - 1))
                         Dim iface As EnvDTE.CodeInterface = intf.base

@@ -213,14 +213,14 @@ Public Class Sproperty
                     ret = member.comment
                     ' An empty comment is filled recursively from that member's own inherited
                     ' comment.
-                    If ret Is Nothing Or ret.Count = 0 Then ret = member.getInheritedComment
-                    If Not ret Is Nothing And ret.Count > 0 Then Return ret
+                    If ret Is Nothing OrElse ret.Count = 0 Then ret = member.getInheritedComment
+                    If Not ret Is Nothing AndAlso ret.Count > 0 Then Return ret
                 End If
             Next
             member = CType(getOverridenMember(), Sproperty)
             If Not member Is Nothing Then
                 ret = member.comment
-                If ret Is Nothing Or ret.Count = 0 Then ret = member.getInheritedComment
+                If ret Is Nothing OrElse ret.Count = 0 Then ret = member.getInheritedComment
             End If
         Catch ex As Exception
         End Try

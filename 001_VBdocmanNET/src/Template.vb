@@ -85,7 +85,8 @@ Start:
 
         Catch ex As Exception
             ' A duplicate macro name in the file also ends up here, because src.Add throws
-            ' inside findMacro.
+            ' inside findMacro. The file is let go before a retry opens it again.
+            If Not sr Is Nothing Then sr.Close()
             If silent Then
                 errno = 3
             Else
@@ -159,6 +160,7 @@ Start:
                     Return
                 End If
                 line = sr.ReadLine
+                currentLine = currentLine + 1
                 currentLine1 = line + vbCr
                 line = Trim(line)
             Loop Until (line = "$end-" & MacroName)
@@ -404,7 +406,12 @@ Start:
             ' call.
             macro = findMacroCall(tpl, j, endd)
             ' No further call exists; the remaining text is still passed to replacement below.
-            If macro = "" Then j = Len(tpl) + 1
+            ' A lone "$" gives an empty name: it stays as text and the scan goes on after it.
+            If macro Is Nothing Then
+                j = Len(tpl) + 1
+            ElseIf macro = "" Then
+                j = j + 1
+            End If
 
             ' Replacement touches only the literal text between the previous call and this
             ' one. From here j and endd are shifted by the change in length. Example: 5 chars
@@ -590,7 +597,7 @@ Start:
 
         If start = 0 Then
             addToLog("WARNING (template file): Wrong syntax of IFNOTEMPTY macro. Unfinished line.")
-            endd = Len(str) + 1
+            endd = macroend + Len(str)
             Return ""
         End If
 
@@ -604,7 +611,7 @@ Start:
         Select Case condition
             Case "DOLIST", "IFNOTEMPTY", ""
                 addToLog("WARNING (template file): Wrong argument """ & condition & """ of IFNOTEMPTY macro.")
-                endd = macroend + start
+                endd = macroend + start - 1
                 Return ""
         End Select
 
@@ -626,7 +633,7 @@ Start:
         While start <= Len(str)
             endd = Len(str)
             tmp = findMacroCall(str, start, endd)
-            If tmp = "" Then
+            If tmp Is Nothing Then
                 start = Len(str) + 1
             Else
                 mcrName = tmp
@@ -655,7 +662,7 @@ Start:
 
         If elsePartEnd = 0 Then
             addToLog("WARNING (template file): Wrong syntax of IFNOTEMPTY macro. $END-IFNOTEMPTY tag missing.")
-            endd = Len(str) + 12
+            endd = macroend + Len(str) - 1
             Return ""
         End If
 
@@ -799,7 +806,7 @@ Start:
         If start = 0 Then
             evaluateDOLIST = ""
             addToLog("WARNING (template file): Wrong syntax of DOLIST macro. Unfinished line.")
-            endd = Len(str) + 1
+            endd = macroend + Len(str)
             Exit Function
         End If
 
@@ -813,7 +820,7 @@ Start:
             Case "DOLIST", "IFNOTEMPTY", ""
                 evaluateDOLIST = ""
                 addToLog("WARNING (template file): Wrong argument """ & listMacro & """ of DOLIST macro.")
-                endd = macroend + start
+                endd = macroend + start - 1
                 Exit Function
         End Select
 
@@ -830,7 +837,7 @@ Start:
         While start <= Len(str)
             endd = Len(str)
             tmp = findMacroCall(str, start, endd)
-            If tmp = "" Then
+            If tmp Is Nothing Then
                 start = Len(str) + 1
             Else
                 macroName = tmp
@@ -854,7 +861,7 @@ Start:
         If listMacroEnd = 0 Then
             evaluateDOLIST = ""
             addToLog("WARNING (template file): Wrong syntax of DOLIST macro. $END-DOLIST tag missing.")
-            endd = Len(str) + 8
+            endd = macroend + Len(str) - 1
             Exit Function
         End If
 

@@ -447,10 +447,9 @@ Public Class VBdocmanCommentParser
                         index = index + 1
                     End While
                     ' Keyed by parameter name so the merge below can look each one up. A
-                    ' second @param with the same name makes Add throw, and the catch then
-                    ' empties the whole first pass, so the merged list carries no documented
-                    ' text.
-                    getParamList.Add(li, li.parameter)
+                    ' second @param with the same name, in any case, is passed over and the
+                    ' first one kept.
+                    If Not getParamList.Contains(li.parameter) Then getParamList.Add(li, li.parameter)
                 End If
                 index = index + 1
             End While
@@ -772,6 +771,7 @@ noTempDescr:
                     li.parameter = temp
                     str = Trim(Mid(str, start))
                 Else
+                    temp = str
                     li.parameter = str
                 End If
                 start = firstWS(str)
@@ -805,7 +805,7 @@ noTempDescr:
                 ' Items are grouped by name in order of first appearance: the first distinct
                 ' name goes to the hidden group, the second to disabled, the third to enabled.
                 ' A fourth distinct name matches no branch and is not added. Grouping uses
-                ' temp, which is assigned only when something follows the name on the line.
+                ' temp, the name.
                 If ic = temp Then
                     hiddenControlsItem.Add(li)
                 ElseIf op = temp Then

@@ -592,7 +592,8 @@ Public Class Wrapper
 		' from the current code.
 		allClassesAndInterfaces = Nothing
 		wrp = getWrapperAt(ep)
-		wrp.addComment()
+		' Outside every code element there is nothing to comment.
+		If Not wrp Is Nothing Then wrp.addComment()
 	End Sub
 	
 	Public Sub addComment()

@@ -115,8 +115,7 @@ Public Class WrapperCollection
     ''' <param name="key">Unique identifier of the item.</param>
     Public Sub Add(ByVal item As Wrapper, ByVal key As String)
         Try
-            ' A duplicate key raises an error that the Catch below swallows, so the item is
-            ' not added and the caller gets no signal.
+            ' A duplicate key raises an error that reaches the caller; the item is not added.
             If getIndexOfKey(key) <> -1 Then
                 Throw New ArgumentException("Key " + key + " already exists in the collection.")
             End If
@@ -127,6 +126,8 @@ Public Class WrapperCollection
             keys(currentPosition) = key
 
             currentPosition += 1
+        Catch ex As ArgumentException
+            Throw
         Catch ex As Exception
         End Try
     End Sub
@@ -172,9 +173,9 @@ Public Class WrapperCollection
             index = -1
 
             For x As Integer = 1 To currentPosition - 1
-                ' VB string equality treats Nothing and an empty string as equal, so either of
-                ' them matches the first slot whose key is Nothing.
-                If keys(x) = key Then
+                ' String.Equals tells Nothing from an empty string, so an empty key does not match
+                ' a slot without a key.
+                If String.Equals(keys(x), key) Then
                     index = x
                     Exit For
                 End If

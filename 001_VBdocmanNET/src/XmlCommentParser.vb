@@ -949,11 +949,12 @@ Public Class XmlCommentParser
         str = Replace(str, vbCrLf, vbCr)
         Dim result As String
 
-        result = Replace(str, "&amp;", "&")
-        result = Replace(result, "&lt;", "<")
+        ' & goes last, so an escaped entity such as "&amp;lt;" stays the text "&lt;".
+        result = Replace(str, "&lt;", "<")
         result = Replace(result, "&gt;", ">")
         result = Replace(result, "&quot;", Chr(34))
         result = Replace(result, "&apos;", "'")
+        result = Replace(result, "&amp;", "&")
 
         unescapeXMLString = result
     End Function

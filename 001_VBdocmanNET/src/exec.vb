@@ -53,9 +53,14 @@ Module exec
                 cmd = Trim(cmd)
                 If cmd <> "" Then
                     ' Each command is echoed first, so the log shows it before its output. A
-                    ' leading "@" skips the echo, following the batch convention.
+                    ' leading "@" skips the echo, following the batch convention. The echoed
+                    ' copy has its redirections and pipes escaped, so the echo only shows them.
                     If Left(cmd, 1) <> "@" Then
-                        batch &= "echo " & cmd
+                        Dim shown As String = cmd
+                        For Each special As String In New String() {"^", "&", "|", "<", ">"}
+                            shown = Replace(shown, special, "^" & special)
+                        Next
+                        batch &= "echo " & shown
                         batch &= vbCr
                     End If
                     batch &= cmd
@@ -113,6 +118,7 @@ Module exec
             ' output pipe. Only standard output is captured.
             output = mySR.ReadToEnd()
             prc.WaitForExit()
+            prc.Close()
             output = Replace(output, vbCrLf, vbLf)
             output = Replace(output, vbLf, vbCrLf)
 

@@ -144,6 +144,9 @@ Partial Public Class frmAddIn
             ' parent leaves the tree shape unchanged.
             If (e.Action <> TreeViewAction.ByKeyboard) Then
                 processTreeOnEvent(e.Node)
+                ' The Click of the same mouse press only clears the flag, whether the node was
+                ' expanded or collapsed.
+                If e.Action = TreeViewAction.ByMouse Then treeNodeAlreadySelected = True
             End If
         Catch exc As Exception
         End Try
@@ -363,6 +366,7 @@ Partial Public Class frmAddIn
             acceptChanges()
             Settings.saveSettingsAsDefault(VBInstance)
         Catch e2 As Exception
+            MsgBox(e2.Message, vbOKOnly Or vbExclamation, "Error while saving the defaults")
         End Try
     End Sub
 

@@ -92,6 +92,8 @@ Partial Public Class frmAddIn
     ''' </summary>
     Private Sub updateTemplateList()
         Try
+            ' Clearing the list raises its selection handler, which resets ttemplatePath.
+            Dim current As String = ttemplatePath
             TemplateDescriptionBox.Text = ""
             Templateslist.Items.Clear()
             Dim files As String() = Directory.GetFiles(ttemplateFolder, "*.vbdt")
@@ -103,7 +105,7 @@ Partial Public Class frmAddIn
                 name = VB.Left(name, Len(name) - Len(".vbdt"))
                 Templateslist.Items.Add(name)
             Next file
-            Dim ti As New FileInfo(ttemplatePath)
+            Dim ti As New FileInfo(current)
             Dim s As String = ti.Name
             s = VB.Left(s, Len(s) - Len(".vbdt"))
             For i As Integer = 0 To Templateslist.Items.Count - 1
