@@ -26,9 +26,9 @@ Friend Class ConfigReader
 #End Region
 
 #Region "Constructors"
-    Public Sub New(ByVal strim As System.IO.Stream)
+    Public Sub New(ByVal sourceStream As System.IO.Stream)
         MyBase.New()
-        strm = strim
+        strm = sourceStream
     End Sub
 #End Region
 
@@ -61,8 +61,8 @@ Friend Class ConfigReader
             ReDim vByte(vlen - 1)
             If strm.Read(vByte, 0, vlen) = vlen Then
 
-                Dim vh As New System.Text.UnicodeEncoding
-                readString = vh.GetString(vByte)
+                Dim encoding As New System.Text.UnicodeEncoding
+                readString = encoding.GetString(vByte)
             End If
         Catch ex As Exception
         End Try

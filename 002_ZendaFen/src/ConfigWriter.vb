@@ -26,9 +26,9 @@ Public Class ConfigWriter
 #End Region
 
 #Region "Constructors"
-    Public Sub New(ByVal strim As System.IO.FileStream)
+    Public Sub New(ByVal targetStream As System.IO.FileStream)
         MyBase.New()
-        strm = strim
+        strm = targetStream
     End Sub
 #End Region
 
@@ -37,8 +37,8 @@ Public Class ConfigWriter
         Try
             ' BitConverter uses machine byte order, little-endian on x86 and x64, which matches
             ' ConfigReader.readInteger.
-            Dim vint() As Byte = BitConverter.GetBytes(number)
-            strm.Write(vint, 0, 4)
+            Dim bytes() As Byte = BitConverter.GetBytes(number)
+            strm.Write(bytes, 0, 4)
         Catch ex As Exception
             ' The caller's write of the whole record fails with it.
             Throw
@@ -50,17 +50,17 @@ Public Class ConfigWriter
             ' Nothing is written as an empty string: a zero length prefix followed by no bytes.
             If str Is Nothing Then str = ""
 
-            Dim vb() As Byte
+            Dim bytes() As Byte
             Dim vlen As Integer
-            Dim vh As New System.Text.UnicodeEncoding
+            Dim encoding As New System.Text.UnicodeEncoding
 
-            vb = vh.GetBytes(str)
+            bytes = encoding.GetBytes(str)
             ' The prefix is a byte count, not a character count. Example: "abc" writes 6 followed
             ' by 6 bytes.
-            vlen = vb.Length
+            vlen = bytes.Length
 
             writeInteger(vlen)
-            strm.Write(vb, 0, vlen)
+            strm.Write(bytes, 0, vlen)
         Catch ex As Exception
             Throw
         End Try
@@ -152,14 +152,14 @@ Public Class ConfigWriter
         ' backup, not from its own content. Returns -1 after restoring from the backup on any
         ' failure.
         Dim fpath As String = ""
-        Dim rete As Integer
+        Dim result As Integer
         Dim fs As System.IO.FileStream
-        Dim vb As Byte()
+        Dim buffer As Byte()
         Dim vl As Long
         ' The range locked below; the file shrinks, so the unlock must name the same range.
         Dim lockedLength As Long
         Try
-            rete = -1 ' failure
+            result = -1 ' failure
             ' our stream
             fpath = stream.Name
             ' now set up our streamreader
@@ -175,12 +175,12 @@ Public Class ConfigWriter
             stream.Seek(0, System.IO.SeekOrigin.Begin)
             ' Truncates first so the result is exactly the backup length minus length.
             stream.SetLength(0)
-            ' ReDim vb(1) gives a two-byte buffer, of which only the first byte is used.
-            ReDim vb(1)
+            ' ReDim buffer(1) gives a two-byte buffer, of which only the first byte is used.
+            ReDim buffer(1)
             ' write all from the beginning until position-1
             For vl = 0 To position - 1
                 ' A backup shorter than position ends the copy with a restore and -1.
-                If fs.Read(vb, 0, 1) = 0 Then
+                If fs.Read(buffer, 0, 1) = 0 Then
                     ' oops
                     Try
                         fs.Close()
@@ -188,15 +188,15 @@ Public Class ConfigWriter
                     Catch ex As Exception
                     End Try
                     restoreFromBackupFile(fpath)
-                    Return rete
+                    Return result
                 End If
-                stream.WriteByte(vb(0))
+                stream.WriteByte(buffer(0))
             Next
             ' so now skip #length bytes
             fs.Seek(length, IO.SeekOrigin.Current)
             ' and copy the rest from the old file to the stream
             Do While fs.Position < fs.Length
-                If fs.Read(vb, 0, 1) = 0 Then
+                If fs.Read(buffer, 0, 1) = 0 Then
                     ' oops
                     Try
                         fs.Close()
@@ -204,9 +204,9 @@ Public Class ConfigWriter
                     Catch ex As Exception
                     End Try
                     restoreFromBackupFile(fpath)
-                    Return rete
+                    Return result
                 End If
-                stream.WriteByte(vb(0))
+                stream.WriteByte(buffer(0))
             Loop
             ' close the backup file
             Try
@@ -215,7 +215,7 @@ Public Class ConfigWriter
             Catch ex As Exception
             End Try
 
-            rete = 0 ' success
+            result = 0 ' success
         Catch ex As Exception
             Try
                 fs.Close()
@@ -226,7 +226,7 @@ Public Class ConfigWriter
             ' throws and is swallowed.
             restoreFromBackupFile(fpath)
         End Try
-        removeByteBlock = rete
+        removeByteBlock = result
     End Function
 #End Region
 

@@ -75,15 +75,14 @@ Friend Class HXCReader
     Public Function getTOC() As String
         Dim res As String = ""
         Try
-            Dim readr As New System.Xml.XmlTextReader(fs)
-            readr.XmlResolver = Nothing
-            readr.WhitespaceHandling = WhitespaceHandling.None
+            Dim reader As New System.Xml.XmlTextReader(fs)
+            reader.XmlResolver = Nothing
+            reader.WhitespaceHandling = WhitespaceHandling.None
             ' The first Read puts the reader on the first node so that the search starts there.
-            readr.Read()
+            reader.Read()
             ' An empty string is returned when there is no TOCDef element.
-            If Not setReaderToNextTag(readr, "TOCDef") Then Return res
-            Dim vt As String = getAttributeValueAtCurrentTag(readr, "File")
-            res = vt
+            If Not setReaderToNextTag(reader, "TOCDef") Then Return res
+            res = getAttributeValueAtCurrentTag(reader, "File")
         Catch ex As Exception
         End Try
         ' The file is read once, so it is let go here.

@@ -5,8 +5,8 @@ Imports System.IO
 ''' </summary>
 Friend Class HXNWriter
     Inherits ConfigWriter
-    Sub New(ByVal strim As FileStream)
-        MyBase.New(strim)
+    Sub New(ByVal targetStream As FileStream)
+        MyBase.New(targetStream)
     End Sub
 
 
@@ -343,8 +343,8 @@ Friend Class HXNReader
     Private mfilters As New Collection
     Private mlocs As New Collection
     Private mplugins As New Collection
-    Sub New(ByVal strim As Stream)
-        MyBase.New(strim)
+    Sub New(ByVal sourceStream As Stream)
+        MyBase.New(sourceStream)
 
     End Sub
 
@@ -612,7 +612,7 @@ Friend Class HXNReader
         Dim obj As Object
 
         For Each obj In col
-            collectionToString = collectionToString & vbCrLf & CType(obj, System.Object).ToString
+            collectionToString = collectionToString & vbCrLf & obj.ToString
         Next
 
 
@@ -625,8 +625,8 @@ End Class
 ''' </summary>
 Friend Class HXLWriter
     Inherits ConfigWriter
-    Sub New(ByVal strim As FileStream)
-        MyBase.New(strim)
+    Sub New(ByVal targetStream As FileStream)
+        MyBase.New(targetStream)
     End Sub
 
     Public Function writeNamespace(ByVal ns As HelpNamespace) As Integer
@@ -734,8 +734,8 @@ End Class
 Friend Class HXLReader
     Inherits ConfigReader
 
-    Sub New(ByVal strim As Stream)
-        MyBase.New(strim)
+    Sub New(ByVal sourceStream As Stream)
+        MyBase.New(sourceStream)
     End Sub
 
     Public Function readNamespace() As HelpNamespace

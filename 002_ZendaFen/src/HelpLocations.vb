@@ -14,7 +14,7 @@ Friend Class HelpLocations
 #Region "Variables"
     Private mloc1 As String = ""
     Private mloc2 As String = ""
-    Private mvid As Integer = 1
+    Private mID As Integer = 1
     Private pos As Long = -1
     Private origLen As Integer = 0
 #End Region
@@ -54,10 +54,10 @@ Friend Class HelpLocations
 
     Public Property ID() As Integer
         Get
-            ID = mvid
+            ID = mID
         End Get
         Set(ByVal Value As Integer)
-            mvid = Value
+            mID = Value
         End Set
     End Property
 

@@ -14,13 +14,13 @@ Friend Class HelpNamespace
     Inherits Object
 
 #Region "Variables"
-    Private namespaceNam As String = ""
-    Private hPath As String = ""
+    Private mnamespaceName As String = ""
+    Private mhxcPath As String = ""
     ''' <summary>
-    ''' descr has no initializer, so description is Nothing until it is set. Len of Nothing is 0, so
+    ''' mdescription has no initializer, so description is Nothing until it is set. Len of Nothing is 0, so
     ''' the lengths still work.
     ''' </summary>
-    Private descr As String
+    Private mdescription As String
     Private pos As Long = -1
     Private origLen As Integer = 0
 #End Region
@@ -28,28 +28,28 @@ Friend Class HelpNamespace
 #Region "Properties"
     Public Property namespaceName() As String
         Get
-            namespaceName = namespaceNam
+            namespaceName = mnamespaceName
         End Get
         Set(ByVal Value As String)
-            namespaceNam = Value
+            mnamespaceName = Value
         End Set
     End Property
 
     Public Property hxcPath() As String
         Get
-            hxcPath = hPath
+            hxcPath = mhxcPath
         End Get
         Set(ByVal Value As String)
-            hPath = Value
+            mhxcPath = Value
         End Set
     End Property
 
     Public Property description() As String
         Get
-            description = descr
+            description = mdescription
         End Get
         Set(ByVal Value As String)
-            descr = Value
+            mdescription = Value
         End Set
     End Property
 
@@ -126,7 +126,7 @@ Friend Class HelpNamespace
 #Region "Overrides"
     Public Overrides Function ToString() As String
         Try
-            Dim ret As String = "Namespace: " & namespaceNam
+            Dim ret As String = "Namespace: " & mnamespaceName
             ret = ret & vbCrLf & "  " & hxcPath
             ret = ret & vbCrLf & "  " & description
             Return ret

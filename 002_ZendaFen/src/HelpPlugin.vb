@@ -15,8 +15,8 @@ Friend Class HelpPlugin
     ''' <summary>
     ''' The position stays -1 and the original length stays 0 until they are set.
     ''' </summary>
-    Private parentN As String = ""
-    Private nestedN As String = ""
+    Private mparentNamespace As String = ""
+    Private mnestedNamespace As String = ""
     Private mparentTOC As String = ""
     Private mnestedTOC As String = ""
     Private mnestedAttr As String = ""
@@ -30,19 +30,19 @@ Friend Class HelpPlugin
     ''' </summary>
     Public Property parentNamespace() As String
         Get
-            parentNamespace = parentN
+            parentNamespace = mparentNamespace
         End Get
         Set(ByVal Value As String)
-            parentN = Value
+            mparentNamespace = Value
         End Set
     End Property
 
     Public Property nestedNamespace() As String
         Get
-            nestedNamespace = nestedN
+            nestedNamespace = mnestedNamespace
         End Get
         Set(ByVal Value As String)
-            nestedN = Value
+            mnestedNamespace = Value
         End Set
     End Property
 

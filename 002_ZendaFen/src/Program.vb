@@ -2,7 +2,7 @@ Option Strict On
 Imports System.IO
 Imports Microsoft.Win32
 
-Module Module1
+Module Program
 
     'Globals
     Friend exeFolder As String
@@ -18,7 +18,7 @@ Module Module1
     Friend help As Boolean = False
     Friend configFile As String = ""
     Friend logFile As String = ""
-    Friend namespac As New HelpNamespace
+    Friend configNamespace As New HelpNamespace
     Friend titles As New Collection
     Friend filters As New Collection
     Friend plugins As New Collection
@@ -88,11 +88,11 @@ Module Module1
                             Exit Select
                         End If
                         retCode = -5
-                        If namespac Is Nothing Then
+                        If configNamespace Is Nothing Then
                             retMessage = "Namespace not specified"
                             Exit Select
                         End If
-                        If namespac.namespaceName = "" Then
+                        If configNamespace.namespaceName = "" Then
                             retMessage = "Namespace not specified"
                             Exit Select
                         End If
@@ -101,11 +101,11 @@ Module Module1
                         ' is not attempted.
                         Exit Select
                     End Try
-                    retCode = register(namespac, titles, filters, plugins, helpSystemFolder)
+                    retCode = register(configNamespace, titles, filters, plugins, helpSystemFolder)
                     If retCode = 0 Then
-                        retMessage = "Namespace " + namespac.namespaceName + " was successfuly registered."
+                        retMessage = "Namespace " + configNamespace.namespaceName + " was successfuly registered."
                     Else
-                        retMessage = "Error! Namespace " + namespac.namespaceName + " was not registered."
+                        retMessage = "Error! Namespace " + configNamespace.namespaceName + " was not registered."
                     End If
                 Case "unregister"
                     Try
@@ -115,11 +115,11 @@ Module Module1
                             Exit Select
                         End If
                         retCode = -5
-                        If namespac Is Nothing Then
+                        If configNamespace Is Nothing Then
                             retMessage = "Namespace not specified"
                             Exit Select
                         End If
-                        If namespac.namespaceName = "" Then
+                        If configNamespace.namespaceName = "" Then
                             retMessage = "Namespace not specified"
                             Exit Select
                         End If
@@ -127,11 +127,11 @@ Module Module1
                     Catch ex As Exception
                         Exit Select
                     End Try
-                    retCode = unregister(namespac, titles, filters, plugins, helpSystemFolder)
+                    retCode = unregister(configNamespace, titles, filters, plugins, helpSystemFolder)
                     If retCode = 0 Then
-                        retMessage = "Namespace " + namespac.namespaceName + " was successfuly unregistered."
+                        retMessage = "Namespace " + configNamespace.namespaceName + " was successfuly unregistered."
                     Else
-                        retMessage = "Error! Namespace " + namespac.namespaceName + " was not unregistered."
+                        retMessage = "Error! Namespace " + configNamespace.namespaceName + " was not unregistered."
                     End If
                 Case "registerCHM"
                     retCode = registerChm(chmFile)
@@ -312,17 +312,17 @@ Module Module1
 
             If File.Exists(configFile) Then
                 cfg = New ConfigFileReader(configFile)
-                namespac = cfg.getNamespace
+                configNamespace = cfg.getNamespace
                 ' hxcPath from the config is taken relative to the executable's folder unless
                 ' rooted.
-                namespac.hxcPath = Path.Combine(exeFolder, namespac.hxcPath)
+                configNamespace.hxcPath = Path.Combine(exeFolder, configNamespace.hxcPath)
                 titles = cfg.getTitles
                 filters = cfg.getFilters
                 plugins = cfg.getPlugins
                 cfg.close()
                 ' Every plugin is nested under the namespace from the same config file.
                 For Each plugin In plugins
-                    plugin.nestedNamespace = namespac.namespaceName
+                    plugin.nestedNamespace = configNamespace.namespaceName
                 Next
             End If
 
@@ -460,13 +460,13 @@ Module Module1
 
             If Not chmFile Is Nothing Then
                 If File.Exists(chmFile) Then
-                    Dim text1token As String = "ms-its:" + chmFile + "::/"
-                    Dim text2token As String = Path.GetFileName(chmFile)
-                    text2token = "ms-its:" + text2token + "::/"
+                    Dim absoluteToken As String = "ms-its:" + chmFile + "::/"
+                    Dim relativeToken As String = Path.GetFileName(chmFile)
+                    relativeToken = "ms-its:" + relativeToken + "::/"
                     ' Rewrites relative CHM links to absolute ones, e.g. ms-its:app.chm::/ becomes
                     ' ms-its:C:\Help\app.chm::/ when -cC:\Help\app.chm is given. The match is
                     ' case-sensitive, and without an existing CHM the XML is copied unchanged.
-                    data = Replace(data, text2token, text1token)
+                    data = Replace(data, relativeToken, absoluteToken)
                 End If
             End If
 
@@ -566,10 +566,10 @@ Module Module1
     ''' </summary>
     Public Function getHelpSystemFolder() As String
         Try
-            Dim HxsPath As String = Environment.GetFolderPath(Environment.SpecialFolder.CommonApplicationData)
-            HxsPath = Path.Combine(HxsPath, "Microsoft Help")
-            If Directory.Exists(HxsPath) Then
-                Return HxsPath
+            Dim helpFolder As String = Environment.GetFolderPath(Environment.SpecialFolder.CommonApplicationData)
+            helpFolder = Path.Combine(helpFolder, "Microsoft Help")
+            If Directory.Exists(helpFolder) Then
+                Return helpFolder
             End If
         Catch ex As Exception
         End Try
@@ -589,8 +589,8 @@ Module Module1
 
     Public Function getVS71path() As String
         Try
-            Dim VS7Key As RegistryKey = Registry.LocalMachine.OpenSubKey("Software\Microsoft\VisualStudio\7.1")
-            Return CStr(VS7Key.GetValue("InstallDir", Nothing))
+            Dim VS71Key As RegistryKey = Registry.LocalMachine.OpenSubKey("Software\Microsoft\VisualStudio\7.1")
+            Return CStr(VS71Key.GetValue("InstallDir", Nothing))
         Catch ex As Exception
 
         End Try
@@ -623,17 +623,17 @@ Module Module1
     End Function
 
     Public Function getLCID71() As String
-        Dim VS7path As String
-        Dim VS7Key As RegistryKey
+        Dim VS71path As String
+        Dim VS71Key As RegistryKey
         Dim lcidString As String
         Dim subKeys() As String
         Try
-            VS7path = getVS71path()
-            VS7Key = Registry.LocalMachine.OpenSubKey("Software\Microsoft\VisualStudio\7.1\Setup\VS\BuildNumber")
-            subKeys = VS7Key.GetValueNames()
+            VS71path = getVS71path()
+            VS71Key = Registry.LocalMachine.OpenSubKey("Software\Microsoft\VisualStudio\7.1\Setup\VS\BuildNumber")
+            subKeys = VS71Key.GetValueNames()
             getLCID71 = "1033"
             For Each lcidString In subKeys
-                If Directory.Exists(Path.Combine(VS7path, "html\xmllinks\" + lcidString)) Then
+                If Directory.Exists(Path.Combine(VS71path, "html\xmllinks\" + lcidString)) Then
                     Return lcidString
                 End If
             Next
