@@ -1613,7 +1613,7 @@ Public Class CommentEditor
             Dim pos As Long
 
             Do
-                pos = findWrapPossition(line, maxLen)
+                pos = findWrapPosition(line, maxLen)
                 If pos <> 0 Then
                     getWrappedLine.Add(Strings.Left(line, CInt(pos - 1)))
                     ' Starting at pos + 1 drops the space or tab used as the break, so wrapped
@@ -1627,7 +1627,7 @@ Public Class CommentEditor
         End Function
 
         ' returns the position of a character in the string to wrap
-        Private Function findWrapPossition(ByVal line As String, ByVal maxLen As Integer) As Long
+        Private Function findWrapPosition(ByVal line As String, ByVal maxLen As Integer) As Long
 
             Dim llen As Integer
             Dim pos As Integer

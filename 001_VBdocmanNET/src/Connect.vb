@@ -272,8 +272,7 @@ Public Class Connect
             If codeBar Is Nothing Then
                 Exit Function
             End If
-            ' 1 is msoControlButton.
-            Me.mcbCodeWindowCommandButton = codeBar.Controls.Add(1)
+            Me.mcbCodeWindowCommandButton = codeBar.Controls.Add(Microsoft.Office.Core.MsoControlType.msoControlButton)
             With Me.mcbCodeWindowCommandButton
                 Try
                     .Caption = "Add VBdocman Comment"
@@ -286,7 +285,7 @@ Public Class Connect
             End With
             Me.CodeMenuHandler = Me.VBInstance.Events.CommandBarEvents(Me.mcbCodeWindowCommandButton)
 
-            Me.mcbCodeWindowEditorCommandButton = codeBar.Controls.Add(1)
+            Me.mcbCodeWindowEditorCommandButton = codeBar.Controls.Add(Microsoft.Office.Core.MsoControlType.msoControlButton)
             With Me.mcbCodeWindowEditorCommandButton
                 Try
                     .Caption = "Comment Editor"
@@ -299,7 +298,7 @@ Public Class Connect
             End With
             Me.CodeMenuHandlerEditor = Me.VBInstance.Events.CommandBarEvents(Me.mcbCodeWindowEditorCommandButton)
 
-            Me.mcbCodeWindowCopyCommandButton = codeBar.Controls.Add(1)
+            Me.mcbCodeWindowCopyCommandButton = codeBar.Controls.Add(Microsoft.Office.Core.MsoControlType.msoControlButton)
             With Me.mcbCodeWindowCopyCommandButton
                 Try
                     .Caption = "Copy Selection as Code"
@@ -334,7 +333,7 @@ Public Class Connect
             End If
             ' Before = Count puts the button ahead of the current last control. For example, with
             ' 10 controls it becomes number 10 and the old last one moves to 11.
-            Me.mcbToolCommandButton = standardBar.Controls.Add(1, , , standardBar.Controls.Count)
+            Me.mcbToolCommandButton = standardBar.Controls.Add(Microsoft.Office.Core.MsoControlType.msoControlButton, , , standardBar.Controls.Count)
             With Me.mcbToolCommandButton
                 Try
                     .Caption = "VBdocman .NET"

@@ -432,9 +432,9 @@ Module Globals
     ''' Adds col2's items to col1 itself and returns col1. col2 is not changed.
     ''' </summary>
     Friend Function concatCollections(ByVal col1 As Collection, ByVal col2 As Collection) As Collection
-        Dim archive As Object
-        For Each archive In col2
-            col1.Add(archive)
+        Dim item As Object
+        For Each item In col2
+            col1.Add(item)
         Next
         Return col1
     End Function

@@ -711,13 +711,13 @@ Start:
 
         Dim listMacro As String
         Dim listBody As String
-        Dim ll As Integer
+        Dim doListLevel As Integer
 
         Dim macroend As Integer
         Dim macroName As String
 
         Dim listObjectsLinks As Collection
-        Dim listIndexLinks As Collection
+        Dim listForms As Collection
         Dim listInterfaces As Collection
         Dim listStructures As Collection
         Dim listDelegates As Collection
@@ -733,50 +733,50 @@ Start:
 
         Dim fullname As String
         '
-        ' ARE TRASHCANS AND MUST NOT REPLACED BECAUSEMECHANISM OFHIDDEN TEMPLATES
+        ' ARE TRASHCANS AND MUST NOT BE REPLACED BECAUSE OF THE MECHANISM OF HIDDEN TEMPLATES
         '
-        Dim listItemF As String
-        Dim listItemL As String
-        Dim listItemN As String
-        Dim listItemP As String
+        Dim listItemFirst As String
+        Dim listItemLast As String
+        Dim listItemNumber As String
+        Dim listItemParam As String
         Dim listItemConst As String
         Dim listItemValue As String
         Dim listItemFile As String
-        Dim listItemV As String
-        Dim listItemFN As String
-        Dim listItemL1 As String
-        Dim listItemLb As String
-        Dim listItemT As String
-        Dim listItemC As String
-        Dim listItemS As String
+        Dim listItemText As String
+        Dim listItemFullname As String
+        Dim listItemLocation As String
+        Dim listItemLabel As String
+        Dim listItemType As String
+        Dim listItemComment As String
+        Dim listItemSummary As String
 
-        Dim listItemH As String
+        Dim listItemHelpID As String
 
         ' Resume Next lets a missing or non-string entry leave a saved value unset instead of
         ' aborting the loop.
         On Error Resume Next
 
-        listItemF = src("LIST-ITEM-FIRST")
-        listItemL = src("LIST-ITEM-LAST")
-        listItemN = src("LIST-ITEM-NUMBER")
-        listItemP = src("LIST-ITEM-PARAM")
+        listItemFirst = src("LIST-ITEM-FIRST")
+        listItemLast = src("LIST-ITEM-LAST")
+        listItemNumber = src("LIST-ITEM-NUMBER")
+        listItemParam = src("LIST-ITEM-PARAM")
         listItemConst = src("LIST-ITEM-CONSTANT")
         listItemFile = src("LIST-ITEM-FILE")
-        listItemV = src("LIST-ITEM")
-        listItemFN = src("LIST-ITEM-FULLNAME")
-        listItemL1 = src("LIST-ITEM-LOCATION")
-        listItemLb = src("LIST-ITEM-LABEL")
-        listItemT = src("LIST-ITEM-TYPE")
-        listItemC = src("LIST-ITEM-COMMENT")
-        listItemS = src("LIST-ITEM-SUMMARY")
-        listItemH = src("LIST-ITEM-HELPID")
+        listItemText = src("LIST-ITEM")
+        listItemFullname = src("LIST-ITEM-FULLNAME")
+        listItemLocation = src("LIST-ITEM-LOCATION")
+        listItemLabel = src("LIST-ITEM-LABEL")
+        listItemType = src("LIST-ITEM-TYPE")
+        listItemComment = src("LIST-ITEM-COMMENT")
+        listItemSummary = src("LIST-ITEM-SUMMARY")
+        listItemHelpID = src("LIST-ITEM-HELPID")
         listItemValue = src("LIST-ITEM-VALUE")
 
         On Error GoTo ErrHandler
 
         listObjectsLinks = CType(src("OBJECTS-LINK-LIST"), Collection)
 
-        listIndexLinks = CType(src("FORMS-LINK-LIST"), Collection)
+        listForms = CType(src("FORMS-LINK-LIST"), Collection)
 
         listInterfaces = CType(src("INTERFACES-LINK-LIST"), Collection)
 
@@ -831,7 +831,7 @@ Start:
         'Searching for 2 parts
         listMacroEnd = 0
         'For cycle for searching 2 parts
-        ll = 0
+        doListLevel = 0
 
         Dim tmp As String
         While start <= Len(str)
@@ -844,13 +844,13 @@ Start:
 
                 Select Case macroName
                     Case "DOLIST"
-                        ll = ll + 1
+                        doListLevel = doListLevel + 1
                     Case "END-DOLIST"
-                        If ll = 0 Then
+                        If doListLevel = 0 Then
                             listMacroEnd = start
                             endd = Len(str)
                         Else
-                            ll = ll - 1
+                            doListLevel = doListLevel - 1
                         End If
                 End Select
                 start = endd + 1
@@ -1010,25 +1010,25 @@ Start:
         Next
 
         'RESTORE THE MACROS
-        setMacroValue("LIST-ITEM-FIRST", listItemF)
-        setMacroValue("LIST-ITEM-LAST", listItemL)
-        setMacroValue("LIST-ITEM-NUMBER", listItemN)
-        setMacroValue("LIST-ITEM-PARAM", listItemP)
+        setMacroValue("LIST-ITEM-FIRST", listItemFirst)
+        setMacroValue("LIST-ITEM-LAST", listItemLast)
+        setMacroValue("LIST-ITEM-NUMBER", listItemNumber)
+        setMacroValue("LIST-ITEM-PARAM", listItemParam)
         setMacroValue("LIST-ITEM-CONSTANT", listItemConst)
         setMacroValue("LIST-ITEM-FILE", listItemFile)
-        setMacroValue("LIST-ITEM", listItemV)
-        setMacroValue("LIST-ITEM-FULLNAME", listItemFN)
-        setMacroValue("LIST-ITEM-LOCATION", listItemL1)
-        setMacroValue("LIST-ITEM-LABEL", listItemLb)
-        setMacroValue("LIST-ITEM-TYPE", listItemT)
-        setMacroValue("LIST-ITEM-COMMENT", listItemC)
-        setMacroValue("LIST-ITEM-SUMMARY", listItemS)
-        setMacroValue("LIST-ITEM-HELPID", listItemH)
+        setMacroValue("LIST-ITEM", listItemText)
+        setMacroValue("LIST-ITEM-FULLNAME", listItemFullname)
+        setMacroValue("LIST-ITEM-LOCATION", listItemLocation)
+        setMacroValue("LIST-ITEM-LABEL", listItemLabel)
+        setMacroValue("LIST-ITEM-TYPE", listItemType)
+        setMacroValue("LIST-ITEM-COMMENT", listItemComment)
+        setMacroValue("LIST-ITEM-SUMMARY", listItemSummary)
+        setMacroValue("LIST-ITEM-HELPID", listItemHelpID)
         setMacroValue("LIST-ITEM-VALUE", listItemValue)
 
         setMacroValue("OBJECTS-LINK-LIST", listObjectsLinks)
 
-        setMacroValue("FORMS-LINK-LIST", listIndexLinks)
+        setMacroValue("FORMS-LINK-LIST", listForms)
 
         setMacroValue("INTERFACES-LINK-LIST", listInterfaces)
         setMacroValue("STRUCTURES-LINK-LIST", listStructures)
@@ -1055,24 +1055,24 @@ Start:
 ErrHandler:
         evaluateDOLIST = ""
         'RESTORE THE MACROS
-        setMacroValue("LIST-ITEM-FIRST", listItemF)
-        setMacroValue("LIST-ITEM-LAST", listItemL)
-        setMacroValue("LIST-ITEM-NUMBER", listItemN)
-        setMacroValue("LIST-ITEM-PARAM", listItemP)
+        setMacroValue("LIST-ITEM-FIRST", listItemFirst)
+        setMacroValue("LIST-ITEM-LAST", listItemLast)
+        setMacroValue("LIST-ITEM-NUMBER", listItemNumber)
+        setMacroValue("LIST-ITEM-PARAM", listItemParam)
         setMacroValue("LIST-ITEM-CONSTANT", listItemConst)
         setMacroValue("LIST-ITEM-FILE", listItemFile)
-        setMacroValue("LIST-ITEM", listItemV)
-        setMacroValue("LIST-ITEM-FULLNAME", listItemFN)
-        setMacroValue("LIST-ITEM-LOCATION", listItemL1)
-        setMacroValue("LIST-ITEM-LABEL", listItemLb)
-        setMacroValue("LIST-ITEM-TYPE", listItemT)
-        setMacroValue("LIST-ITEM-COMMENT", listItemC)
-        setMacroValue("LIST-ITEM-SUMMARY", listItemS)
-        setMacroValue("LIST-ITEM-HELPID", listItemH)
+        setMacroValue("LIST-ITEM", listItemText)
+        setMacroValue("LIST-ITEM-FULLNAME", listItemFullname)
+        setMacroValue("LIST-ITEM-LOCATION", listItemLocation)
+        setMacroValue("LIST-ITEM-LABEL", listItemLabel)
+        setMacroValue("LIST-ITEM-TYPE", listItemType)
+        setMacroValue("LIST-ITEM-COMMENT", listItemComment)
+        setMacroValue("LIST-ITEM-SUMMARY", listItemSummary)
+        setMacroValue("LIST-ITEM-HELPID", listItemHelpID)
         setMacroValue("LIST-ITEM-VALUE", listItemValue)
 
         setMacroValue("OBJECTS-LINK-LIST", listObjectsLinks)
-        setMacroValue("FORMS-LINK-LIST", listIndexLinks)
+        setMacroValue("FORMS-LINK-LIST", listForms)
         setMacroValue("INTERFACES-LINK-LIST", listInterfaces)
         setMacroValue("STRUCTURES-LINK-LIST", listStructures)
         setMacroValue("DELEGATES-LINK-LIST", listDelegates)

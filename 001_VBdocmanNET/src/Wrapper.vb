@@ -46,7 +46,7 @@ Public Class Wrapper
 	' If one of the preceeding conditions is not verified, the caching
 	' is not necessary.
 	
-	Friend cachedDescription As String = CStr(Nothing)
+	Friend cachedDescription As String = Nothing
 	Friend cachedParams As Collection = Nothing
 	Friend cachedAppliesList As Collection = Nothing
 	Friend cachedPropsList As Collection = Nothing
@@ -68,14 +68,14 @@ Public Class Wrapper
 	Friend cachedNamespacesList As Collection = Nothing
 	Private cachedKind As vsCMElement = CType(0, vsCMElement)
 	Private cachedDTE As EnvDTE.DTE = Nothing
-	Private cachedName As String = CStr(Nothing)
-	Private cachedFullName As String = CStr(Nothing)
+	Private cachedName As String = Nothing
+	Private cachedFullName As String = Nothing
 	Private mchildrenWrappers As Collection = New Collection
 	Private cachedhasCorrectMember As Integer = 0
 	Private cachedStartPoint As EditPoint = Nothing
 	Private cachedEndPoint As EditPoint = Nothing
-	Private cachedEncodedLink As String = CStr(Nothing)
-	Private cachedParentName As String = CStr(Nothing)
+	Private cachedEncodedLink As String = Nothing
+	Private cachedParentName As String = Nothing
 	
 	' Wrapper's constructors set default name and members values.
 	' The real values are assigned by the wrapper creation function (wrapMember
@@ -582,7 +582,7 @@ Public Class Wrapper
 		' Add a generated comment to the element at the caret position
 		
 		Dim ts As TextSelection
-		ts = CType(CType(vbinstance, EnvDTE._DTE).ActiveDocument.Selection, TextSelection)
+		ts = CType(vbinstance.ActiveDocument.Selection, TextSelection)
 		Dim ep As EditPoint
 		ep = ts.ActivePoint.CreateEditPoint
 		
@@ -1822,102 +1822,100 @@ Public Class Wrapper
 	Public Sub groupChildren()
 		' Group children by type
 		
-		Dim ns As Collection
-		Dim ni As Collection
-		Dim ns1 As Collection
+		Dim namespaces As Collection
+		Dim interfaces As Collection
+		Dim structures As Collection
 		
-		Dim Cls As Collection
-		Dim Cls1 As Collection
-		Dim del As Collection
-		Dim meth As Collection
-		Dim fn As Collection
-		Dim [prop] As Collection
+		Dim classes As Collection
+		Dim enumerations As Collection
+		Dim delegates As Collection
+		Dim modules As Collection
+		Dim methods As Collection
+		Dim properties As Collection
 		
-		Dim objs As Collection
-		Dim evt As Collection
-		Dim cst As Collection
-		Dim declr As Collection
+		Dim variables As Collection
+		Dim events As Collection
+		Dim constants As Collection
+		Dim declares As Collection
 		
 		Dim obj As Wrapper
 		Dim objType As String
 		
-		Dim allf As Collection
-		allf = New Collection
+		Dim sorted As Collection
 		
-		ns = New Collection
-		Cls = New Collection
-		ni = New Collection
-		ns1 = New Collection
-		Cls1 = New Collection
-		meth = New Collection
-		del = New Collection
-		fn = New Collection
-		[prop] = New Collection
-		objs = New Collection
-		evt = New Collection
-		cst = New Collection
-		declr = New Collection
+		namespaces = New Collection
+		classes = New Collection
+		interfaces = New Collection
+		structures = New Collection
+		enumerations = New Collection
+		modules = New Collection
+		delegates = New Collection
+		methods = New Collection
+		properties = New Collection
+		variables = New Collection
+		events = New Collection
+		constants = New Collection
+		declares = New Collection
 	
-		allf = sortWrappers(childrenWrappers)
+		sorted = sortWrappers(childrenWrappers)
 		
 		' The output order is: namespaces, classes, interfaces, structures, enumerations, modules,
 		' delegates, methods, properties, variables, events, constants, declares. Each group keeps
 		' the sortWrappers order. Types not tested here, such as Sattribute, are dropped from
 		' childrenWrappers.
-		For	Each obj In allf
+		For	Each obj In sorted
 			'NAMESPACE, INTERFACE, CLASS, MODULE, DELEGATE, ENUMERATION, EVENT, METHOD, PROPERTY
 			'CONSTANT, VARIABLE, DECLARE
 			objType = TypeName(obj)
 			If objType = "Snamespace" Then
-				' A Nothing key adds the item without a key, so same-named wrappers such as
-				' overloads are all kept.
-				ns.Add(obj, CStr(Nothing))
+				' Added without a key, so same-named wrappers such as overloads are all kept.
+				namespaces.Add(obj)
 			ElseIf objType = "Sinterface" Then
-				ni.Add(obj, CStr(Nothing))
+				interfaces.Add(obj)
 			ElseIf objType = "Sstructure" Then
-				ns1.Add(obj, CStr(Nothing))
+				structures.Add(obj)
 			ElseIf objType = "Senumeration" Then
-				Cls1.Add(obj, CStr(Nothing))
+				enumerations.Add(obj)
 			ElseIf objType = "Sclass" Then
 				If obj.kind = vsCMElement.vsCMElementModule Then
-					' meth collects modules, which are therefore placed after enumerations.
-					meth.Add(obj, CStr(Nothing))
+					' Modules are placed after enumerations.
+					modules.Add(obj)
 				Else
-					Cls.Add(obj, CStr(Nothing))
+					classes.Add(obj)
 				End If
 			ElseIf objType = "Sdelegate" Then
-				del.Add(obj, CStr(Nothing))
+				delegates.Add(obj)
 			ElseIf objType = "Smethod" Then
-				fn.Add(obj, CStr(Nothing))
+				methods.Add(obj)
 			ElseIf objType = "Sproperty" Then
-				[prop].Add(obj, CStr(Nothing))
+				properties.Add(obj)
 			ElseIf objType = "Svariable" Then
-				objs.Add(obj, CStr(Nothing))
+				variables.Add(obj)
 			ElseIf objType = "Sevent" Then
-				evt.Add(obj, CStr(Nothing))
+				events.Add(obj)
 			ElseIf objType = "Sconstant" Then
-				cst.Add(obj, CStr(Nothing))
+				constants.Add(obj)
 			ElseIf objType = "Sdeclare" Then
-				declr.Add(obj, CStr(Nothing))
+				declares.Add(obj)
 			End If
 		Next obj
-		Dim allfinal As Collection
-		allfinal = New Collection
-		concatCollections(allfinal, ns)
-		concatCollections(allfinal, Cls)
-		concatCollections(allfinal, ni)
-		concatCollections(allfinal, ns1)
-		concatCollections(allfinal, Cls1)
-		concatCollections(allfinal, meth)
-		concatCollections(allfinal, del)
+		Dim grouped As Collection
+		grouped = New Collection
+		concatCollections(grouped, namespaces)
+		concatCollections(grouped, classes)
+		concatCollections(grouped, interfaces)
+		concatCollections(grouped, structures)
+		concatCollections(grouped, enumerations)
+		concatCollections(grouped, modules)
+		concatCollections(grouped, delegates)
 		
-		concatCollections(allfinal, fn)
-		concatCollections(allfinal, [prop])
-		concatCollections(allfinal, objs)
-		concatCollections(allfinal, evt)
-		concatCollections(allfinal, cst)
-		concatCollections(allfinal, declr)
-		Me.childrenWrappers = allfinal
+		concatCollections(grouped, methods)
+		concatCollections(grouped, properties)
+		concatCollections(grouped, variables)
+		concatCollections(grouped, events)
+		concatCollections(grouped, constants)
+		concatCollections(grouped, declares)
+		Me.childrenWrappers = grouped
 	End Sub
 
 	Public Overridable Function compile() As String
@@ -2108,7 +2106,7 @@ Public Class Wrapper
 	' retrieving and formatting information in the source code
 	' ************************************************************************************
 	
-	Protected cachedSourceCode As String = CStr(Nothing)
+	Protected cachedSourceCode As String = Nothing
 	Public Overridable Function getSourceCode() As String
 		' returns the source code of the member
 		
@@ -2139,7 +2137,7 @@ Public Class Wrapper
 		End Try
 	End Function
 	
-	Private cachedDeclaration As String = CStr(Nothing)
+	Private cachedDeclaration As String = Nothing
 	Public Overridable Function getDeclaration() As String
 		' Return the declaration of the member, formatted with one parameter
 		' for each line
@@ -2164,7 +2162,7 @@ Public Class Wrapper
 		Return decl
 	End Function
 	
-	Private cachedOneLineDeclaration As String = CStr(Nothing)
+	Private cachedOneLineDeclaration As String = Nothing
 	Public Overridable Function getOneLineDeclaration() As String
 		' Return the declaration of the member in a single line
 		

@@ -69,7 +69,7 @@ Partial Public Class frmAddIn
         Me.Label4 = New System.Windows.Forms.Label
         Me.GroupBox3 = New System.Windows.Forms.GroupBox
         Me.Panel_compile2 = New System.Windows.Forms.Panel
-        Me.DeselctAllBtn = New System.Windows.Forms.Button
+        Me.DeselectAllBtn = New System.Windows.Forms.Button
         Me.SelectAllBtn = New System.Windows.Forms.Button
         Me.ModulesList = New System.Windows.Forms.ListView
         Me.PrjNameLabel = New System.Windows.Forms.Label
@@ -609,7 +609,7 @@ Partial Public Class frmAddIn
         '
         'Panel_compile2
         '
-        Me.Panel_compile2.Controls.AddRange(New System.Windows.Forms.Control() {Me.DeselctAllBtn, Me.SelectAllBtn, Me.ModulesList, Me.PrjNameLabel, Me.Label2, Me.GroupBox4})
+        Me.Panel_compile2.Controls.AddRange(New System.Windows.Forms.Control() {Me.DeselectAllBtn, Me.SelectAllBtn, Me.ModulesList, Me.PrjNameLabel, Me.Label2, Me.GroupBox4})
         Me.HelpProvider1.SetHelpKeyword(Me.Panel_compile2, "compile opt_2.htm")
         Me.HelpProvider1.SetHelpNavigator(Me.Panel_compile2, System.Windows.Forms.HelpNavigator.Topic)
         Me.Panel_compile2.Location = New System.Drawing.Point(188, 12)
@@ -618,14 +618,14 @@ Partial Public Class frmAddIn
         Me.Panel_compile2.Size = New System.Drawing.Size(396, 316)
         Me.Panel_compile2.TabIndex = 9
         '
-        'DeselctAllBtn
+        'DeselectAllBtn
         '
-        Me.DeselctAllBtn.ImeMode = System.Windows.Forms.ImeMode.NoControl
-        Me.DeselctAllBtn.Location = New System.Drawing.Point(268, 280)
-        Me.DeselctAllBtn.Name = "DeselctAllBtn"
-        Me.DeselctAllBtn.Size = New System.Drawing.Size(112, 24)
-        Me.DeselctAllBtn.TabIndex = 2
-        Me.DeselctAllBtn.Text = "Deselect All"
+        Me.DeselectAllBtn.ImeMode = System.Windows.Forms.ImeMode.NoControl
+        Me.DeselectAllBtn.Location = New System.Drawing.Point(268, 280)
+        Me.DeselectAllBtn.Name = "DeselectAllBtn"
+        Me.DeselectAllBtn.Size = New System.Drawing.Size(112, 24)
+        Me.DeselectAllBtn.TabIndex = 2
+        Me.DeselectAllBtn.Text = "Deselect All"
         '
         'SelectAllBtn
         '

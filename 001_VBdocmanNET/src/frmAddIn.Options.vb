@@ -164,7 +164,7 @@ Partial Public Class frmAddIn
         Next itm
     End Sub
 
-    Private Sub DeselctAllBtn_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles DeselctAllBtn.Click
+    Private Sub DeselectAllBtn_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles DeselectAllBtn.Click
         On Error Resume Next
         Dim itm As ListViewItem
         For Each itm In ModulesList.Items

@@ -57,7 +57,7 @@ Partial Public Class frmAddIn
     Friend WithEvents CheckBox21 As System.Windows.Forms.CheckBox
     Friend WithEvents CheckBox20 As System.Windows.Forms.CheckBox
     Friend WithEvents GroupBox6 As System.Windows.Forms.GroupBox
-    Friend WithEvents DeselctAllBtn As System.Windows.Forms.Button
+    Friend WithEvents DeselectAllBtn As System.Windows.Forms.Button
     Friend WithEvents CheckBox44 As System.Windows.Forms.CheckBox
     Friend WithEvents OpenFileDialog1 As System.Windows.Forms.OpenFileDialog
     Friend WithEvents Label53 As System.Windows.Forms.Label
