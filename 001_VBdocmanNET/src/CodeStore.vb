@@ -165,12 +165,12 @@ Public Class CodeStore
         initSettings()
         ' Choosing Yes clears addSee itself; nothing in this method sets it back.
         If addSee And comNonCommented Then
-            Dim vb As MsgBoxResult
-            vb = MsgBox("You have checked to automatically find interesting links. " & _
+            Dim answer As MsgBoxResult
+            answer = MsgBox("You have checked to automatically find interesting links. " & _
                         "With many non-commented members this may significantly prolong compile time. " & _
                         "Do you want to temporarily disable this option during this compilation?", _
                         MsgBoxStyle.YesNo Or MsgBoxStyle.Question, "Do you want to disable automatic interesting links?")
-            If vb = MsgBoxResult.Yes Then
+            If answer = MsgBoxResult.Yes Then
                 addSee = False
             End If
         End If
@@ -204,8 +204,8 @@ Public Class CodeStore
 
         ' Only "UTF-8", after trimming spaces and tabs, selects UTF-8 output. Any other value,
         ' including an empty macro, means no special encoding.
-        Dim chEnc As String = LTrimAlsoTabs(Trim(template.evaluateMacro("CHAR-ENCODING", False)))
-        If chEnc = "UTF-8" Then
+        Dim charEncoding As String = LTrimAlsoTabs(Trim(template.evaluateMacro("CHAR-ENCODING", False)))
+        If charEncoding = "UTF-8" Then
             FileOperations.outputEncoding = FileOperations.oEncoding.utf_8
         Else
             FileOperations.outputEncoding = FileOperations.oEncoding.none
@@ -282,24 +282,23 @@ Public Class CodeStore
 
 
         'solution name macro
-        Dim x As String = ""
+        Dim solutionName As String
         ' Solution name is the solution file name without its extension, for example
         ' "C:\src\Shop.sln" gives "Shop".
-        x = CType(CType(compiledProject.DTE, EnvDTE._DTE).Solution, EnvDTE._Solution).FullName
-        x = System.IO.Path.GetFileNameWithoutExtension(x)
-        template.setMacroValue("SOLUTION-NAME", x)
+        solutionName = compiledProject.DTE.Solution.FullName
+        solutionName = System.IO.Path.GetFileNameWithoutExtension(solutionName)
+        template.setMacroValue("SOLUTION-NAME", solutionName)
 
         'vbdoc-path macro
-        Dim vbp As String = appPath
-        template.setMacroValue("VBDOC-PATH", Replace(vbp, "$", "$$"))
+        template.setMacroValue("VBDOC-PATH", Replace(appPath, "$", "$$"))
 
         'template-path macro
-        Dim tp As String = templateFolder
+        Dim folder As String = templateFolder
         ' A trailing backslash is dropped, so "C:\tpl\" becomes "C:\tpl".
-        If Right(tp, 1) = "\" Then
-            tp = Left(tp, Len(tp) - 1)
+        If Right(folder, 1) = "\" Then
+            folder = Left(folder, Len(folder) - 1)
         End If
-        template.setMacroValue("TEMPLATE-PATH", Replace(tp, "$", "$$"))
+        template.setMacroValue("TEMPLATE-PATH", Replace(folder, "$", "$$"))
 
 
         'edit the output path so that it doesn't end with a backslash
@@ -319,7 +318,7 @@ Public Class CodeStore
         template.setMacroValue("TITLE-PAGE-TEXT", titlePageText)
         template.setMacroValue("TOPIC-FOOTER", pageFooterText)
 
-        Dim gl As Collection = New Collection
+        Dim groupProjects As Collection = New Collection
         Dim litem As ListItem
 
         If compileGroup Then
@@ -327,11 +326,11 @@ Public Class CodeStore
                 litem = New ListItem
                 ' Each item name is a double-quote character followed by the project name.
                 litem.name = """" & prj.Name
-                gl.Add(litem)
+                groupProjects.Add(litem)
             Next
         End If
         ' Without compileGroup the macro still receives an empty collection.
-        template.setMacroValue("GROUP-PROJECTS-LIST", gl)
+        template.setMacroValue("GROUP-PROJECTS-LIST", groupProjects)
 
         'if desired, create XML documentation 
         If comWriteDescription Then
@@ -370,8 +369,8 @@ Public Class CodeStore
             End If
             '--- compile group contents file ------
             mProgressDlg.ShowProgress("solution's contents...")
-            Dim cext As String = template.evaluateMacro("CONTENTS-EXT", False)
-            fileErr = saveCompiledTextToFiles(outputPath & projName & cext, template.evaluateMacro("vbdoc-group-contents-body", False))
+            Dim contentsExt As String = template.evaluateMacro("CONTENTS-EXT", False)
+            fileErr = saveCompiledTextToFiles(outputPath & projName & contentsExt, template.evaluateMacro("vbdoc-group-contents-body", False))
 
             Application.DoEvents()
             If stopped Then
@@ -488,10 +487,10 @@ Public Class CodeStore
             newText = text
             ' i is 0 when no marker is present, so text without any marker is saved whole to
             ' defaultFile.
-            i = InStr(newText, "~!@#$%^&*()|+_\?><;vbdocman':")
+            i = InStr(newText, newFileDelimiter)
             Do While Not (i = 0)
                 fText = Left(newText, i - 1)
-                newText = Mid(newText, i + Len("~!@#$%^&*()|+_\?><;vbdocman':"))
+                newText = Mid(newText, i + Len(newFileDelimiter))
 
                 'gets the next line and extracts file path from it
                 j = InStr(newText, vbCr)
@@ -510,7 +509,7 @@ Public Class CodeStore
                 ' The path is used as written in the compiled text; it is not combined with
                 ' outputPath here.
                 saveFile = line
-                i = InStr(newText, "~!@#$%^&*()|+_\?><;vbdocman':")
+                i = InStr(newText, newFileDelimiter)
             Loop
             'saves the last text
             fileErr = FileOperations.saveToFile(saveFile, newText, False)
@@ -1134,11 +1133,11 @@ Public Class CodeStore
             Dim p As Wrapper
             Select Case TypeName(wrapper)
                 Case "Sclass", "Sinterface", "Sstructure"
-                    Dim group As Object
-                    group = wrapper.fullName
+                    Dim containerName As Object
+                    containerName = wrapper.fullName
                     Dim sn As String
                     For Each p In properties
-                        If p.parentName = group Then
+                        If p.parentName = containerName Then
 
                             sn = p.name
                             propList.Add(New ListItem(p, sn), LCase(sn))
@@ -1150,7 +1149,6 @@ Public Class CodeStore
                         Dim curBase As Collection
                         Dim curLink As ListItem
                         While Not (base Is Nothing)
-                            curBase = New Collection
                             ' Each base level is added with its label as key. Items for private
                             ' members are skipped, and the rest get an 'inherited from' comment
                             ' naming their parent.
@@ -1187,18 +1185,18 @@ Public Class CodeStore
             Dim p As Wrapper
             Select Case TypeName(wrapper)
                 Case "Sclass", "Sinterface", "Sstructure"
-                    Dim group As Object
-                    group = wrapper.fullName
+                    Dim containerName As Object
+                    containerName = wrapper.fullName
                     Dim sn As String
                     For Each p In methods
                         If (CType(p, Smethod)).functionKind() <> EnvDTE.vsCMFunction.vsCMFunctionConstructor _
-                                                    And p.parentName = group Then
+                                                    And p.parentName = containerName Then
                             sn = p.name
                             methodList.Add(New ListItem(p, sn), LCase(sn))
                         End If
                     Next
                     For Each p In declares
-                        If p.parentName = group Then
+                        If p.parentName = containerName Then
                             sn = p.name
                             methodList.Add(New ListItem(p, sn), LCase(sn))
                         End If
@@ -1211,7 +1209,6 @@ Public Class CodeStore
                         Dim curLink As ListItem
                         While Not (base Is Nothing)
 
-                            curBase = New Collection
                             curBase = ListItem.cloneListItems(getMethodsList(base))
 
                             For Each curLink In curBase
@@ -1249,12 +1246,12 @@ Public Class CodeStore
             Select Case TypeName(wrapper)
 
                 Case "Sclass", "Sinterface", "Sstructure"
-                    Dim group As Object
-                    group = wrapper.fullName
+                    Dim containerName As Object
+                    containerName = wrapper.fullName
                     Dim sn As Object
                     For Each p In methods
                         If (p.functionKind() = EnvDTE.vsCMFunction.vsCMFunctionConstructor) _
-                                                    And (p.parentName = group) Then
+                                                    And (p.parentName = containerName) Then
                             classHelp = p.parentName
                             l = InStrRev(classHelp, ".")
                             classHelp = Mid(classHelp, l + 1)
@@ -1271,7 +1268,6 @@ Public Class CodeStore
                         Dim curLink As ListItem
                         While Not (base Is Nothing)
 
-                            curBase = New Collection
                             curBase = ListItem.cloneListItems(getConstructorsList(base))
 
                             For Each curLink In curBase
@@ -1427,10 +1423,10 @@ Public Class CodeStore
             Dim p As Wrapper
             Select Case TypeName(wrapper)
                 Case "Sclass", "Sinterface", "Sstructure"
-                    Dim group As Object
-                    group = wrapper.fullName
+                    Dim containerName As Object
+                    containerName = wrapper.fullName
                     For Each p In events
-                        If (p.parentName = group) Then
+                        If (p.parentName = containerName) Then
                             evntList.Add(New ListItem(p), p.name)
                         End If
                     Next
@@ -1440,7 +1436,6 @@ Public Class CodeStore
                         Dim curBase As Collection
                         Dim curLink As ListItem
                         While Not (base Is Nothing)
-                            curBase = New Collection
                             curBase = ListItem.cloneListItems(getEventsList(base))
 
                             For Each curLink In curBase
@@ -1471,10 +1466,10 @@ Public Class CodeStore
         Else
             namespaceList = New Collection
             Dim p As Wrapper
-            Dim group As Object
-            group = wrapper.fullName
+            Dim containerName As Object
+            containerName = wrapper.fullName
             For Each p In namespaces
-                If (p.parentName = group) Then
+                If (p.parentName = containerName) Then
                     namespaceList.Add(New ListItem(p), p.name)
                 End If
             Next
@@ -1495,12 +1490,12 @@ Public Class CodeStore
         Else
             classList = New Collection
             Dim p As Wrapper
-            Dim group As Object
+            Dim containerName As Object
             Select Case TypeName(wrapper)
                 Case "Snamespace", "Sclass", "Sinterface", "Sstructure", "Smodule"
-                    group = wrapper.fullName
+                    containerName = wrapper.fullName
                     For Each p In classes
-                        If (p.parentName = group) Then
+                        If (p.parentName = containerName) Then
                             If showFormsSeparate Then
                                 If Not (p.isForm()) And Not (p.kind = EnvDTE.vsCMElement.vsCMElementModule) Then
                                     classList.Add(New ListItem(p), p.name)
@@ -1579,12 +1574,12 @@ Public Class CodeStore
             If wrapper.kind <> EnvDTE.vsCMElement.vsCMElementClass Then
                 Return subClassesList
             End If
-            Dim group As Object
-            group = wrapper.fullName
+            Dim containerName As Object
+            containerName = wrapper.fullName
             Dim targetSclass As Sclass
             For Each targetSclass In classes
                 If (targetSclass.kind = EnvDTE.vsCMElement.vsCMElementClass) Then
-                    If (targetSclass.baseFullName = group) Then
+                    If (targetSclass.baseFullName = containerName) Then
                         subClassesList.Add(New ListItem(targetSclass, targetSclass.fullName), targetSclass.fullName)
                     End If
                 End If
@@ -1611,12 +1606,12 @@ Public Class CodeStore
                 Return FormsList
             End If
             Dim p As Wrapper
-            Dim group As Object
+            Dim containerName As Object
             Select Case TypeName(wrapper)
                 Case "Snamespace", "Sclass", "Sinterface", "Sstructure", "Smodule"
-                    group = wrapper.fullName
+                    containerName = wrapper.fullName
                     For Each p In classes
-                        If (p.isForm() And p.parentName = group) Then
+                        If (p.isForm() And p.parentName = containerName) Then
                             FormsList.Add(New ListItem(p), p.name)
                         End If
                     Next
@@ -1638,13 +1633,13 @@ Public Class CodeStore
         Else
             modulesList = New Collection
             Dim p As Wrapper
-            Dim group As Object
+            Dim containerName As Object
             Select Case TypeName(wrapper)
                 'Just namespaces
                 Case "Snamespace"
-                    group = wrapper.fullName
+                    containerName = wrapper.fullName
                     For Each p In classes
-                        If (p.parentName = group) Then
+                        If (p.parentName = containerName) Then
                             If (p.kind = EnvDTE.vsCMElement.vsCMElementModule) Then
                                 modulesList.Add(New ListItem(p), p.name)
                             End If
@@ -1668,12 +1663,12 @@ Public Class CodeStore
         Else
             interList = New Collection
             Dim p As Wrapper
-            Dim group As Object
+            Dim containerName As Object
             Select Case TypeName(wrapper)
                 Case "Snamespace", "Sclass", "Sinterface", "Sstructure", "Smodule"
-                    group = wrapper.fullName
+                    containerName = wrapper.fullName
                     For Each p In interfaces
-                        If (p.parentName = group) Then
+                        If (p.parentName = containerName) Then
                             interList.Add(New ListItem(p), p.name)
                         End If
                     Next
@@ -1693,12 +1688,12 @@ Public Class CodeStore
 
             structList = New Collection
             Dim p As Wrapper
-            Dim group As Object
+            Dim containerName As Object
             Select Case TypeName(wrapper)
                 Case "Snamespace", "Sclass", "Sinterface", "Sstructure", "Smodule"
-                    group = wrapper.fullName
+                    containerName = wrapper.fullName
                     For Each p In structures
-                        If (p.parentName = group) Then
+                        If (p.parentName = containerName) Then
                             structList.Add(New ListItem(p), p.name)
 
                         End If
@@ -1720,12 +1715,12 @@ Public Class CodeStore
 
             enumList = New Collection
             Dim p As Wrapper
-            Dim group As Object
+            Dim containerName As Object
             Select Case TypeName(wrapper)
                 Case "Snamespace", "Sclass", "Sinterface", "Sstructure", "Smodule"
-                    group = wrapper.fullName
+                    containerName = wrapper.fullName
                     For Each p In enumerations
-                        If (p.parentName = group) Then
+                        If (p.parentName = containerName) Then
                             enumList.Add(New ListItem(p), p.name)
                         End If
                     Next
@@ -1746,12 +1741,12 @@ Public Class CodeStore
 
             deleList = New Collection
             Dim p As Wrapper
-            Dim group As Object
+            Dim containerName As Object
             Select Case TypeName(wrapper)
                 Case "Snamespace", "Sclass", "Sinterface", "Sstructure", "Smodule"
-                    group = wrapper.fullName
+                    containerName = wrapper.fullName
                     For Each p In delegates
-                        If (p.parentName = group) Then
+                        If (p.parentName = containerName) Then
                             deleList.Add(New ListItem(p), p.name)
                         End If
                     Next
@@ -1775,12 +1770,12 @@ Public Class CodeStore
         Else
             varList = New Collection
             Dim p As Wrapper
-            Dim group As Object
+            Dim containerName As Object
             Select Case TypeName(wrapper)
                 Case "Snamespace", "Sclass", "Sinterface", "Sstructure", "Smodule"
-                    group = wrapper.fullName
+                    containerName = wrapper.fullName
                     For Each p In variables
-                        If (p.parentName = group) Then
+                        If (p.parentName = containerName) Then
                             varList.Add(New ListItem(p), p.name)
                         End If
                     Next
@@ -1792,7 +1787,6 @@ Public Class CodeStore
                         Dim curLink As ListItem
                         While Not (base Is Nothing)
 
-                            curBase = New Collection
                             curBase = ListItem.cloneListItems(getVariablesList(base))
 
                             For Each curLink In curBase
@@ -1826,11 +1820,11 @@ Public Class CodeStore
             Dim p As Wrapper
             Select Case TypeName(wrapper)
                 Case "Snamespace", "Sclass", "Sinterface", "Sstructure", "Smodule", "Senumeration"
-                    Dim group As Object
-                    group = wrapper.fullName
+                    Dim containerName As Object
+                    containerName = wrapper.fullName
                     Dim l As ListItem
                     For Each p In constants
-                        If (p.parentName = group) Then
+                        If (p.parentName = containerName) Then
                             l = New ListItem(p)
                             l.constant = l.name
                             l.constantValue = CType(p, Sconstant).constantValue
@@ -1845,7 +1839,6 @@ Public Class CodeStore
                         Dim curLink As ListItem
                         While Not (base Is Nothing)
 
-                            curBase = New Collection
                             curBase = ListItem.cloneListItems(getConstantsList(base))
 
                             For Each curLink In curBase

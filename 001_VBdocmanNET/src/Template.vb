@@ -553,7 +553,7 @@ Start:
     ''' steps over inserted text.
     ''' </summary>
     Private Function evaluateINNEWFILE() As String
-        evaluateINNEWFILE = "~!@#$%^&*()|+_\?><;vbdocman':"
+        evaluateINNEWFILE = newFileDelimiter
     End Function
 
 
