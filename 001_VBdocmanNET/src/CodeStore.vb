@@ -2378,7 +2378,7 @@ Public Class CodeStore
     ''' </summary>
     Public Shared Function findEndOfPropertyAt(ByVal currentEp As EnvDTE.EditPoint, Optional ByVal inInterface As Boolean = False) As EnvDTE.EditPoint
         Try
-            Dim rez As Boolean
+            Dim found As Boolean
             Dim subep As EnvDTE.EditPoint
             Dim stPoint As EnvDTE.EditPoint
             stPoint = currentEp.CreateEditPoint
@@ -2389,9 +2389,9 @@ Public Class CodeStore
                 stPoint = Wrapper.getExpressionLastEp(subep)
             Else
                 'the 'End Property' keyword is searched from the current position
-                rez = subep.FindPattern("(^|\:):Wh*End Property", _
+                found = subep.FindPattern("(^|\:):Wh*End Property", _
                       EnvDTE.vsFindOptions.vsFindOptionsRegularExpression, stPoint)
-                If (rez = False) Then
+                If (found = False) Then
                     stPoint = currentEp.CreateEditPoint
                     stPoint.MoveToAbsoluteOffset(currentEp.AbsoluteCharOffset)
                 End If

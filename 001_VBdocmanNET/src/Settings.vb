@@ -116,8 +116,7 @@ Module Settings
     ''' </summary>
     Private Function getProp(ByVal g As EnvDTE.Globals, ByVal name As String) As Object
         name = "VBdocman_" + name
-        Dim result As Object = g.VariableValue(name)
-        Return result
+        Return g.VariableValue(name)
     End Function
     Private Sub clearAllModules(ByVal g As EnvDTE.Globals)
         Try
@@ -451,10 +450,10 @@ Module Settings
     End Function
     Public Function getSDK2inProgramFilesFolder() As String
         Try
-            Dim appPath As String = Environment.GetFolderPath(Environment.SpecialFolder.ProgramFiles)
-            appPath = System.IO.Path.Combine(appPath, "Microsoft Help 2.0 SDK")
-            If System.IO.Directory.Exists(appPath) Then
-                getSDK2inProgramFilesFolder = appPath
+            Dim sdkFolder As String = Environment.GetFolderPath(Environment.SpecialFolder.ProgramFiles)
+            sdkFolder = System.IO.Path.Combine(sdkFolder, "Microsoft Help 2.0 SDK")
+            If System.IO.Directory.Exists(sdkFolder) Then
+                getSDK2inProgramFilesFolder = sdkFolder
             End If
 
         Catch
@@ -495,11 +494,11 @@ Module Settings
                         result.Add(entry, entry.Name)
                     Else
                         If entry.ProjectItems.Count > 0 Then
-                            Dim subResult As New Collection
+                            Dim subResult As Collection
                             subResult = getAllModules(entry.ProjectItems)
-                            Dim i As EnvDTE.ProjectItem
-                            For Each i In subResult
-                                result.Add(i, i.Name)
+                            Dim item As EnvDTE.ProjectItem
+                            For Each item In subResult
+                                result.Add(item, item.Name)
                             Next
                         End If
                     End If

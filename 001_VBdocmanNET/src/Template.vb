@@ -111,11 +111,7 @@ Start:
     ''' and a double space adds an empty entry that shifts every later pair.
     ''' </summary>
     Public Function parseReplaceMacro(ByVal macro As String) As String()
-        Dim tempArr() As String
-
-        tempArr = Split(macro, " ", , CompareMethod.Text)
-
-        Return tempArr
+        Return Split(macro, " ", , CompareMethod.Text)
     End Function
 
     ''' <summary>
@@ -144,13 +140,13 @@ Start:
         ' until a trimmed line equals "$end-" plus the name as written. For "$vbdoc-body$" the
         ' name here is still "vbdoc-body$", so the terminator is "$end-vbdoc-body$".
         If Mid(MacroName, 1, 6) = "vbdoc-" Then
-            Dim currentLine1 As String = ""
+            Dim previousLine As String = ""
 
             MacroValue = ""
             Do
                 ' Each line is appended one pass later, so the terminator line itself is never
                 ' added. Lines keep their own indentation and end in vbCr.
-                MacroValue += currentLine1
+                MacroValue += previousLine
 
                 ' Without a terminator the macro is logged and dropped; nothing is added to
                 ' src.
@@ -161,7 +157,7 @@ Start:
                 End If
                 line = sr.ReadLine
                 currentLine = currentLine + 1
-                currentLine1 = line + vbCr
+                previousLine = line + vbCr
                 line = Trim(line)
             Loop Until (line = "$end-" & MacroName)
         Else
@@ -274,33 +270,33 @@ Start:
     ''' returns the bare name. An exception returns the name wrapped in "$".
     ''' </summary>
     Public Function evaluateMacro(ByVal macroName As String, Optional ByVal isNestedEvaluation As Boolean = False) As String
-        Dim rez As String
-        Dim rezText As String
+        Dim macroText As String
+        Dim expanded As String
 
         Try
             If TypeName(src(macroName)) = "String" Then
-                rez = CStr(src(macroName))
+                macroText = CStr(src(macroName))
             Else
                 Return macroName
             End If
 
             If isReadOnlyMacro(macroName) Then
-                rezText = evaluateText(rez, True)
+                expanded = evaluateText(macroText, True)
             Else
-                rezText = evaluateText(rez)
+                expanded = evaluateText(macroText)
             End If
 
             ' Only the outermost call collapses "$$" to "$". Nested results keep the escape,
             ' so each pair is turned into one "$" exactly once.
             If Not isNestedEvaluation Then
-                rezText = Replace(rezText, "$$", "$")
+                expanded = Replace(expanded, "$$", "$")
             End If
 
         Catch ex As Exception
-            rezText = "$" & macroName & "$"
+            expanded = "$" & macroName & "$"
         End Try
 
-        Return rezText
+        Return expanded
     End Function
 
     ''' <summary>
@@ -390,7 +386,7 @@ Start:
         ' Expands every macro call in tpl from left to right. Each result is spliced in and
         ' then stepped over, never rescanned, so "$" inside a result is not parsed again here.
         Dim endd As Integer
-        Dim rez As String
+        Dim value As String
         Dim From As Integer
         Dim macro As String
 
@@ -430,31 +426,31 @@ Start:
                 ' their block, so the splice below removes the entire block.
                 Select Case macro
                     Case "NEXT-ID"
-                        rez = evaluateNEXTID()
+                        value = evaluateNEXTID()
                     Case "IN-NEW-FILE"
-                        rez = evaluateINNEWFILE()
+                        value = evaluateINNEWFILE()
                     Case "COUNTER"
-                        rez = evaluateCOUNTER()
+                        value = evaluateCOUNTER()
                     Case "RESET-COUNTER"
-                        rez = evaluateRESETCOUNTER()
+                        value = evaluateRESETCOUNTER()
                     Case "INC-COUNTER"
-                        rez = evaluateINCCOUNTER()
+                        value = evaluateINCCOUNTER()
                     Case "DEC-COUNTER"
-                        rez = evaluateDECCOUNTER()
+                        value = evaluateDECCOUNTER()
                     Case "REPLACE-ON"
-                        rez = evaluateREPLACEON()
+                        value = evaluateREPLACEON()
                     Case "REPLACE-OFF"
-                        rez = evaluateREPLACEOFF()
+                        value = evaluateREPLACEOFF()
                     Case "DOLIST"
-                        rez = evaluateDOLIST(tpl, j, endd)
+                        value = evaluateDOLIST(tpl, j, endd)
                     Case "IFNOTEMPTY"
-                        rez = evaluateIFNOTEMPTY(tpl, j, endd)
+                        value = evaluateIFNOTEMPTY(tpl, j, endd)
                     Case Else
-                        rez = evaluateMacro(macro, True)
+                        value = evaluateMacro(macro, True)
                 End Select
                 ' The counter macros return Nothing, which splices in as empty text.
-                tpl = replaceFromTo(tpl, rez, j, endd)
-                j = j + Len(rez)
+                tpl = replaceFromTo(tpl, value, j, endd)
+                j = j + Len(value)
             End If
 
         End While
@@ -471,7 +467,7 @@ Start:
         'str can be null sized
         'start and endd are any integers
         'findMacroCall is a text between after $ sign on start position and another $ sign
-        Dim W As Integer
+        Dim lineEnd As Integer
         Dim find As String
 
         While start <= endd
@@ -483,8 +479,8 @@ Start:
                 start = start + 2
             Else
                 find = Mid(str, start)
-                W = InStr(1, find, vbCr)
-                If W <> 0 Then find = Left(find, W - 1)
+                lineEnd = InStr(1, find, vbCr)
+                If lineEnd <> 0 Then find = Left(find, lineEnd - 1)
                 find = getMacroName(find)
                 ' Example: "$FOO$" at start 1 gives find "FOO$", so endd = 1 + 4 = 5, the
                 ' closing "$".
@@ -498,14 +494,14 @@ Start:
     End Function
 
     ''' <summary>
-    ''' Replaces positions From..tto inclusive. Example: "abcde", "X", 2, 4 gives "aXe".
+    ''' Replaces positions From..upTo inclusive. Example: "abcde", "X", 2, 4 gives "aXe".
     ''' </summary>
-    Private Function replaceFromTo(ByVal str As String, ByVal repl As String, ByVal From As Integer, ByVal tto As Integer) As String
+    Private Function replaceFromTo(ByVal str As String, ByVal replacement As String, ByVal From As Integer, ByVal upTo As Integer) As String
         Dim s As String
 
         s = Left(str, From - 1)
-        s = s & repl
-        s = s & Mid(str, tto + 1)
+        s = s & replacement
+        s = s & Mid(str, upTo + 1)
 
         Return s
     End Function
@@ -526,7 +522,7 @@ Start:
 
 #End Region
 
-#Region "Counter macrosses"
+#Region "Counter macros"
     Private Function evaluateCOUNTER() As String
         Return CStr(counter)
     End Function
