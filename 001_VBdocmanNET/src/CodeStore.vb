@@ -1104,7 +1104,7 @@ Public Class CodeStore
             appliesList = New Collection
             Dim p As Wrapper
             Try
-                p = CType(all.Item(CStr(wrapper.parentName)), Wrapper)
+                p = CType(all.Item(wrapper.parentName), Wrapper)
                 Select Case TypeName(p)
                     Case "Sclass", "Sinterface", "Sstructure"
                         appliesList.Add(New ListItem(p, p.name), p.fullName)

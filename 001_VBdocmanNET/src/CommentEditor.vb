@@ -854,9 +854,9 @@ Public Class CommentEditor
 
             row = myDataTable.NewRow
 
-            row.Item("Constant Name") = CType(x.constant, Object)
-            row.Item("Value") = CType(x.constantValue, Object)
-            row.Item("Description") = CType(x.label, Object)
+            row.Item("Constant Name") = x.constant
+            row.Item("Value") = x.constantValue
+            row.Item("Description") = x.label
 
             ' adds the row to the table
             myDataTable.Rows.Add(row)
@@ -1000,9 +1000,8 @@ Public Class CommentEditor
                 ' A result whose name is already in the list is skipped.
                 If Not isInListBox(x, SeeAlsoList) Then
                     Try
-                        ' When the target is not a Wrapper, the name returned by the dialog is
-                        ' kept.
-                        x.name = CType(x.targetWrapper, Wrapper).fullName
+                        ' Without a target, the name returned by the dialog is kept.
+                        x.name = x.targetWrapper.fullName
                     Catch ee As Exception
 
                     End Try

@@ -38,7 +38,7 @@ Public Class Link
     ''' hex UTF-16 code. For example "a.b" becomes "a_002Eb". An empty link leaves r unassigned, so
     ''' Nothing is returned.
     ''' </summary>
-    Public Shared Function encodeLink2(ByVal link As String) As String
+    Public Shared Function encodeLinkCharacters(ByVal link As String) As String
         Dim i As Integer
         Dim c, r As String
         For i = 1 To Len(link)
@@ -87,30 +87,27 @@ Public Class Link
         'The type is specified by atatching "T:", "P:", "F:" or "M:" before Product namespace.class.member specification
         'Paraneters have to be comas separated if specified inside brackets.
         'For constructros member name has to be "#Ctor"
-        Dim parseLinks As String
+        Dim result As String
         Try
-            parseLinks = link
+            result = link
             parent = ""
             If Left(link, 1) = """" Then
                 parent = Mid(link, 2)
 
             Else
-                Dim obj As Object = getWrapperFromLink(store.compiledWrapper, link)
-                wrapper = obj
-                If obj Is Nothing Then
+                wrapper = getWrapperFromLink(store.compiledWrapper, link)
+                If wrapper Is Nothing Then
                     parent = ""
                 Else
-                    link = getLinkFromWrapper(obj)
-                    obj = Nothing
                     parent = wrapper.parentName
-                    parseLinks = wrapper.name
+                    result = wrapper.name
                 End If
             End If
         Catch
             ' Any failure still returns the link unchanged.
             parent = ""
         End Try
-        Return parseLinks
+        Return result
     End Function
 
     ''' <summary>
@@ -120,13 +117,12 @@ Public Class Link
     Public Shared Function canonizeLink(ByVal wrapper As Wrapper, ByVal link As String) As String
         Dim result As String
         Try
-            Dim ww As Wrapper = getWrapperFromLink(wrapper, link)
-            If ww Is Nothing Then
+            Dim target As Wrapper = getWrapperFromLink(wrapper, link)
+            If target Is Nothing Then
                 result = link
             Else
-                result = getLinkFromWrapper(ww)
+                result = getLinkFromWrapper(target)
             End If
-            ww = Nothing
         Catch
             result = link
         End Try
@@ -142,7 +138,7 @@ Public Class Link
         Dim strLink As String
         Dim strPrefix As String
         Dim res As Wrapper
-        Dim MethodWithNoTypePrefix As Boolean = False
+        Dim unresolved As Boolean = False
 
         Try
             ' Quoted text is a label, never a reference.
@@ -171,8 +167,7 @@ Public Class Link
                 res = store.all(strLink)
             Catch verr As Exception
 
-                ' From here this flag means the link is still unresolved.
-                MethodWithNoTypePrefix = True
+                unresolved = True
 
                 ' ".Foo" in a member whose parentName is "NS.C" becomes "NS.C.Foo".
                 If Left(strLink, 1) = "." Then
@@ -180,9 +175,9 @@ Public Class Link
                     strLink = wrapper.parentName & strLink
                     Try
                         res = store.all(strLink)
-                        MethodWithNoTypePrefix = False
+                        unresolved = False
                     Catch
-                        MethodWithNoTypePrefix = True
+                        unresolved = True
                     End Try
 
                 ElseIf InStr(strLink, ".") = 0 Then
@@ -195,7 +190,7 @@ Public Class Link
                             'kind of links. Only links to defined classes and interfaces
                             'are put to See Also section
                             res = getClassWithFullName(wrapper.namespac.FullName & "." & strLink)
-                            If Not res Is Nothing Then MethodWithNoTypePrefix = False
+                            If Not res Is Nothing Then unresolved = False
                         Case Else
                             'Relative link is not allowed to type with no perent namespace specified.
                             addToLog("Warning: The link '" & link & "' in '" & wrapper.uniqueId & "' member has wrong syntax. Reference type in this case can be only 'T:'.")
@@ -206,12 +201,12 @@ Public Class Link
                     Try
                         'Try to resolve type related link
                         res = store.all(wrapper.namespac.FullName & "." & strLink)
-                        If Not res Is Nothing Then MethodWithNoTypePrefix = False
+                        If Not res Is Nothing Then unresolved = False
                     Catch
                     End Try
                 End If
 
-                If MethodWithNoTypePrefix Then
+                If unresolved Then
                     'try to find methods without type prefix.
                     'check if type is not explicitly specified -
                     'assumes that the prreper type is method
@@ -224,18 +219,18 @@ Public Class Link
                                 If res Is Nothing Then
                                     res = getPropertyWithFullName(strLink)
                                 End If
-                                If Not res Is Nothing Then MethodWithNoTypePrefix = False
+                                If Not res Is Nothing Then unresolved = False
                             Case "M:"
                                 res = getMethodWithFullName(strLink)
-                                If Not res Is Nothing Then MethodWithNoTypePrefix = False
+                                If Not res Is Nothing Then unresolved = False
                             Case "P:"
                                 res = getPropertyWithFullName(strLink)
-                                If Not res Is Nothing Then MethodWithNoTypePrefix = False
+                                If Not res Is Nothing Then unresolved = False
                         End Select
                     End If
                 End If
 
-                If MethodWithNoTypePrefix Then
+                If unresolved Then
                     If warnDeadLink Then
                         addToLog("Warning: The dead link '" & link & "' was found in '" & wrapper.uniqueId & "' member.")
                     End If

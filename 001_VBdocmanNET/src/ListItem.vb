@@ -190,12 +190,12 @@ Public Class ListItem
                         targetWrapper = target
                         If target Is Nothing Then
                             name = mname
-                            GoTo End_Renamed
+                            GoTo Finish
                         End If
                     Else
                         ' File entry: the name is the text after the leading quote.
                         name = Mid(mname, 2)
-                        GoTo End_Renamed
+                        GoTo Finish
                     End If
                 Else
                     ' Once a Wrapper is known, its own name wins over mname unless auto-generation
@@ -208,7 +208,7 @@ Public Class ListItem
                 End If
             Catch
             End Try
-End_Renamed: 
+Finish: 
         End Get
         Set(ByVal Value As String)
             mname = Value
@@ -424,48 +424,48 @@ End_Renamed:
     End Function
 	
     Public Shared Function sortCollection(ByVal items As Microsoft.VisualBasic.Collection) As Microsoft.VisualBasic.Collection
-        Dim items2() As ListItem
+        Dim itemArray() As ListItem
         Dim length As Integer
         Dim index As Integer
         sortCollection = New Microsoft.VisualBasic.Collection
         Try
             length = items.Count
             ' An empty input returns a new empty collection.
-            If length = 0 Then GoTo End_Renamed
-            ReDim items2(length - 1)
+            If length = 0 Then GoTo Finish
+            ReDim itemArray(length - 1)
             For index = 0 To length - 1
                 ' Collection is 1-based and the array is 0-based, hence index + 1. The result is
                 ' rebuilt without keys.
-                items2(index) = items.Item(index + 1)
+                itemArray(index) = items.Item(index + 1)
             Next index
-            Array.Sort(items2, New ListItemComparer)
+            Array.Sort(itemArray, New ListItemComparer)
             For index = 0 To length - 1
-                sortCollection.Add(items2(index))
+                sortCollection.Add(itemArray(index))
             Next
         Catch e As Exception
         End Try
-End_Renamed: 
+Finish: 
     End Function
 	
     Public Shared Function sortCollectionByName(ByVal items As Microsoft.VisualBasic.Collection) As Microsoft.VisualBasic.Collection
-        Dim items2() As ListItem
+        Dim itemArray() As ListItem
         Dim length As Integer
         Dim index As Integer
         sortCollectionByName = New Microsoft.VisualBasic.Collection
         Try
             length = items.Count
-            If length = 0 Then GoTo End_Renamed
-            ReDim items2(length - 1)
+            If length = 0 Then GoTo Finish
+            ReDim itemArray(length - 1)
             For index = 0 To length - 1
-                items2(index) = items.Item(index + 1)
+                itemArray(index) = items.Item(index + 1)
             Next index
-            Array.Sort(items2, New ListItemNameComparer)
+            Array.Sort(itemArray, New ListItemNameComparer)
             For index = 0 To length - 1
-                sortCollectionByName.Add(items2(index))
+                sortCollectionByName.Add(itemArray(index))
             Next
         Catch e As Exception
         End Try
-End_Renamed: 
+Finish: 
     End Function
 	
     Public Class ListItemComparer

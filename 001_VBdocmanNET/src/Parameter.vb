@@ -80,7 +80,6 @@ Public Class Parameter
         mvaraType = "Object"
         mvaraDefault = ""
         Try
-            VBinstance = VBinstance
             Call parseParamString(paramDeclaration)
         Catch e As Exception
         End Try
@@ -104,14 +103,7 @@ Public Class Parameter
     Private Sub parse(ByVal param As EnvDTE.CodeParameter)
         Dim paramDeclaration As String
         Dim index As Long
-        paramDeclaration = ""
         paramDeclaration = getParamDeclarationString(param)
-        index = findTokenNotInQuote(paramDeclaration, "ByVal ", 1)
-        If index <> 0 Then
-            mvaraByVal = True
-        Else
-            mvaraByVal = False
-        End If
         index = findTokenNotInQuote(paramDeclaration, "Optional ", 1)
         If index <> 0 Then
             mvaraOptional = True
@@ -151,12 +143,12 @@ Public Class Parameter
 	
     Private Function getParamDeclarationString(ByVal param As EnvDTE.CodeParameter) As String
         Dim result As String
-        Dim editPoint, vbeditPoint As EnvDTE.EditPoint
+        Dim endEditPoint, startEditPoint As EnvDTE.EditPoint
         result = ""
         Try
-            vbeditPoint = param.StartPoint.CreateEditPoint
-            editPoint = param.EndPoint.CreateEditPoint
-            result = vbeditPoint.GetText(editPoint)
+            startEditPoint = param.StartPoint.CreateEditPoint
+            endEditPoint = param.EndPoint.CreateEditPoint
+            result = startEditPoint.GetText(endEditPoint)
             ' Joins continued lines (" _" followed by CR) into one line so the token searches see
             ' a single declaration. Only CR is replaced; a following LF stays.
             result = Replace(result, " _" & vbCr, " ")
@@ -177,7 +169,6 @@ Public Class Parameter
     'just outside parentheses, finds the terminating parenth
     'Requires declaration string and location of first character to start evaluating
     Private Shared Function findTerminatingParenth(ByVal str As String, ByVal start As Integer) As Integer
-        Dim result As Long
         Dim index1, index2 As Long
         ' Each ")" that has a "(" before it is taken as closing a nested pair and skipped. For
         ' "Sub F(a() As Integer, b As Long)" this gives 32. No ")" returns 0.
@@ -187,14 +178,13 @@ Public Class Parameter
             index2 = findTokenNotInQuote(str, "(", start)
             start = index1 + 1
         Loop While index2 > 0 And index2 < index1
-        result = index1
-        findTerminatingParenth = result
+        findTerminatingParenth = index1
     End Function
 	
     Public Shared Function parseParamsFromDeclaration(ByVal declaration As String, Optional ByVal vbinstance As DTE = Nothing) As Microsoft.VisualBasic.Collection
         Dim result As Microsoft.VisualBasic.Collection
         Dim param As Parameter
-        Dim index, startIndex, endIndex2 As Integer
+        Dim index, startIndex, endIndex As Integer
         Dim paramsDeclaration As String
         Try
             result = New Microsoft.VisualBasic.Collection
@@ -205,10 +195,10 @@ Public Class Parameter
                 If index > 0 Then declaration = Mid(declaration, index + 1)
             End If
             startIndex = InStr(1, declaration, "(") + 1
-            endIndex2 = endOfArgs(declaration) - 1
+            endIndex = endOfArgs(declaration) - 1
             ' For the example above this yields "a() As Integer, b As Long". With no ")" the
             ' length goes negative, Left throws, and the empty collection is returned.
-            paramsDeclaration = Left(declaration, endIndex2)
+            paramsDeclaration = Left(declaration, endIndex)
             paramsDeclaration = Mid(paramsDeclaration, startIndex)
             'arg declarations separated by ", "
             Do While paramsDeclaration <> ""
@@ -235,24 +225,24 @@ Public Class Parameter
 
         Dim indexParens, indexLast As Integer
 
-        Dim isByValPass As Boolean
-        isByValPass = False
+        Dim hasPassingKeyword As Boolean
+        hasPassingKeyword = False
 
-        ' isByValPass marks that an explicit passing keyword leads the line. "ByVal " and "ByRef "
+        ' hasPassingKeyword marks that an explicit passing keyword leads the line. "ByVal " and "ByRef "
         ' have the same length, so one skip covers both.
         index = findTokenNotInQuote(line, "ByRef ", 1)
         If index <> 0 Then
-            isByValPass = True
+            hasPassingKeyword = True
         End If
 
         index = findTokenNotInQuote(line, "ByVal ", 1)
         If index <> 0 Then
             mvaraByVal = True
-            isByValPass = True
+            hasPassingKeyword = True
         Else
             ' Only ByRef, found above, passes by reference; with no keyword at all the language
             ' passes by value.
-            mvaraByVal = Not isByValPass
+            mvaraByVal = Not hasPassingKeyword
         End If
 
         index = findTokenNotInQuote(line, "Optional ", 1)
@@ -301,7 +291,7 @@ Public Class Parameter
         ' The prefixes are skipped by their lengths, not found by position, so they must lead the
         ' line. LTrim then removes leftover spaces.
         If isOptional Then index = index + Len("Optional ")
-        If isByValPass Then index = index + Len("ByVal ")
+        If hasPassingKeyword Then index = index + Len("ByVal ")
         If isParamArray Then index = index + Len("ParamArray ")
         line = Mid(line, index) 'get string just after beginning string
         line = LTrim(line)

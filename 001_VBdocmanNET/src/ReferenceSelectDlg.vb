@@ -259,8 +259,8 @@ Public Class ReferenceSelectDlg
                     ' check below skips any with the same fullName already present.
                     If md IsNot globalNamespace AndAlso md.parentName = namespac.FullName Then
                         Dim alreadyPresent As Boolean = False
-                        For Each nw As Wrapper In globalNamespace.childrenWrappers
-                            If nw.fullName = md.fullName Then
+                        For Each child As Wrapper In globalNamespace.childrenWrappers
+                            If child.fullName = md.fullName Then
                                 alreadyPresent = True
                                 Exit For
                             End If
@@ -335,7 +335,7 @@ Public Class ReferenceSelectDlg
                     s = Link.canonizeLink(wrapper, s)
                 Catch ex As Exception
                 End Try
-                Dim s1 As String = s
+                Dim canonicalLink As String = s
 
                 Dim col As TreeNodeCollection = TreeView1.Nodes 'base collection
                 ' Walk the dotted link one segment at a time. For example, "NS.Class1.Method1"
@@ -358,12 +358,12 @@ Public Class ReferenceSelectDlg
                     index = InStr(s, ".")
                 End While
 
-                ' The final match compares the full canonical link s1, not the last segment, so
+                ' The final match compares the full canonical link canonicalLink, not the last segment, so
                 ' overloads with the same name are told apart. Without a match no node is
                 ' selected, and the tree is not focused, which would select its first node.
                 TreeView1.SelectedNode = Nothing
                 For Each md In col
-                    If Link.getLinkFromWrapper(CType(md.Tag, Wrapper)) = s1 Then
+                    If Link.getLinkFromWrapper(CType(md.Tag, Wrapper)) = canonicalLink Then
                         TreeView1.SelectedNode = md
                         TreeView1.Select()
                         Exit For

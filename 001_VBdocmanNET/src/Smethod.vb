@@ -268,8 +268,8 @@ xit:
             ' Implemented interface members are tried first, then the overridden base member. The
             ' first non-empty comment wins, found recursively up each chain.
             Dim col As Collection = SourceCodeParser.findMethodImplements(Me)
-            For Each tmp2 As Wrapper In col
-                Dim par As Smethod = CType(tmp2, Smethod)
+            For Each implemented As Wrapper In col
+                Dim par As Smethod = CType(implemented, Smethod)
                 If Not par Is Nothing Then
                     getInheritedComment = par.comment
                     If getInheritedComment Is Nothing OrElse getInheritedComment.Count = 0 Then
@@ -279,7 +279,7 @@ xit:
                         GoTo xit
                     End If
                 End If
-            Next tmp2
+            Next implemented
 
             Dim tmp As Smethod = CType(getOverridenMember(), Smethod)
             If Not tmp Is Nothing Then

@@ -84,12 +84,12 @@ Public Class VBdocmanCommentParser
         ' Splitting on vbCr alone leaves the Lf of a CrLf pair at the start of the next item.
         ' An empty string gives one empty item.
         stringToCollection = New Collection
-        Dim x As String
-        Dim y As String()
-        y = Split(str, vbCr)
-        For Each x In y
-            stringToCollection.Add(x)
-        Next x
+        Dim line As String
+        Dim lines As String()
+        lines = Split(str, vbCr)
+        For Each line In lines
+            stringToCollection.Add(line)
+        Next line
     End Function
 
     '****************************************************
@@ -100,17 +100,17 @@ Public Class VBdocmanCommentParser
     Private Function collectionToString(ByVal col As Collection) As String
         ' Joined with vbCr only, so stringToCollection restores the same items as long as no
         ' item contains vbCr.
-        Dim Flag As Boolean = True
+        Dim isFirst As Boolean = True
         collectionToString = ""
-        Dim x As String
-        For Each x In col
-            If Flag Then
-                Flag = False
-                collectionToString = x
+        Dim line As String
+        For Each line In col
+            If isFirst Then
+                isFirst = False
+                collectionToString = line
             Else
-                collectionToString = collectionToString & vbCr & x
+                collectionToString = collectionToString & vbCr & line
             End If
-        Next x
+        Next line
     End Function
 
     '****************************************************
@@ -120,35 +120,35 @@ Public Class VBdocmanCommentParser
     '****************************************************
     Public Function firstWS(ByVal str As String) As Long
         'takes string and returns the location of the first tab or space
-        Dim i1 As Long
-        Dim i2 As Long
+        Dim tabPos As Long
+        Dim spacePos As Long
 
         ' Returns the 1-based position of the first space or tab, or 0 when there is neither;
         ' callers cut the leading word before it.
-        i1 = InStr(1, str, vbTab)
-        i2 = InStr(1, str, " ")
+        tabPos = InStr(1, str, vbTab)
+        spacePos = InStr(1, str, " ")
 
-        If i1 = 0& And i2 = 0& Then
+        If tabPos = 0& And spacePos = 0& Then
             'no white space found
             firstWS = 0&
         Else
             ' If only one kind of blank occurs, the missing position is set one past the found
-            ' one so the comparison below picks the found one. Example: for "a b", i1 = 0 and
-            ' i2 = 2, so i1 becomes 3 and 2 is returned.
-            If i1 = 0& Then
-                i1 = i2 + 1&
+            ' one so the comparison below picks the found one. Example: for "a b", tabPos = 0 and
+            ' spacePos = 2, so tabPos becomes 3 and 2 is returned.
+            If tabPos = 0& Then
+                tabPos = spacePos + 1&
             End If
 
-            If i2 = 0& Then
-                i2 = i1 + 1&
+            If spacePos = 0& Then
+                spacePos = tabPos + 1&
             End If
         End If
 
         ' When neither is found both are 0, and this still yields 0.
-        If i1 < i2 Then
-            firstWS = i1
+        If tabPos < spacePos Then
+            firstWS = tabPos
         Else
-            firstWS = i2
+            firstWS = spacePos
         End If
 
     End Function
@@ -465,21 +465,21 @@ Public Class VBdocmanCommentParser
                     'we want to merge the parameters specified in the parser with those found in the wrapper
                     'to forbid conflicts, VB.Net documentation wins over VBdocman documentation.
                     'the code below merges these two collections
-                    Dim temp As CodeParameter
-                    Dim o As Object
+                    Dim codeParam As CodeParameter
+                    Dim item As Object
                     Dim col As New Collection
 
                     ' The result follows the signature: one entry per real parameter, in
                     ' declaration order, documented or not. @param names that match no
                     ' parameter are dropped.
-                    For Each o In Me.parsedWrapper.getParamCollection
+                    For Each item In Me.parsedWrapper.getParamCollection
                         ' The wrapper may hand back CodeParameter objects or Parameter
                         ' instances; both branches build the same label.
-                        If TypeName(o) = "CodeParameter" Then
-                            temp = o
-                            Dim p As Parameter = New Parameter(temp)
+                        If TypeName(item) = "CodeParameter" Then
+                            codeParam = item
+                            Dim p As Parameter = New Parameter(codeParam)
                             Dim pli As ListItem = New ListItem
-                            pli.parameter = temp.Name
+                            pli.parameter = codeParam.Name
 
                             If p.isOptional Then
                                 pli.label = "Optional."
@@ -499,7 +499,7 @@ Public Class VBdocmanCommentParser
                             Try
                                 ' A parameter without an @param line raises here and keeps an
                                 ' empty description.
-                                label = CType(getParamList.Item(temp.Name), ListItem).label
+                                label = CType(getParamList.Item(codeParam.Name), ListItem).label
                             Catch ex As Exception
 
                             End Try
@@ -516,28 +516,28 @@ Public Class VBdocmanCommentParser
                             pli.name = pli.parameter
                             col.Add(pli)
                         Else
-                            Dim temp2 As Parameter
-                            temp2 = o
+                            Dim param As Parameter
+                            param = item
                             Dim pli As ListItem = New ListItem
-                            pli.parameter = temp2.paramName
+                            pli.parameter = param.paramName
 
-                            If temp2.isOptional Then
+                            If param.isOptional Then
                                 pli.label = "Optional."
-                                If temp2.defaultValue <> "" Then
-                                    pli.label = pli.label & " Default value is " & temp2.defaultValue & "."
+                                If param.defaultValue <> "" Then
+                                    pli.label = pli.label & " Default value is " & param.defaultValue & "."
                                 End If
                             Else
                                 pli.label = "Required."
                             End If
 
-                            If temp2.isParamArray Then
+                            If param.isParamArray Then
                                 pli.label = pli.label & " ParamArray, comma-delimited list of values."
                             End If
 
                             Dim label As String = ""
 
                             Try
-                                label = CType(getParamList.Item(temp2.paramName), ListItem).label
+                                label = CType(getParamList.Item(param.paramName), ListItem).label
                             Catch ex As Exception
 
                             End Try
@@ -547,7 +547,7 @@ Public Class VBdocmanCommentParser
                             pli.name = pli.parameter
                             col.Add(pli)
                         End If
-                    Next o
+                    Next item
 
                     getParamList = col
                 Case Else
@@ -727,9 +727,9 @@ noTempDescr:
         'since initial condition has to be the first property defined for the settingsSheet In this case(hackssssss!)
         'we keep track it explicitly here so that is is the first item goes in the first collection, we need the collecton
         'of the custom controls in an ordered manner
-        Dim ic As String = ""
-        Dim op As String = ""
-        Dim ch As String = ""
+        Dim hiddenName As String = ""
+        Dim disabledName As String = ""
+        Dim enabledName As String = ""
 
         'The three "sub-colleciotns" respectively contain hidden elements, disabled elements, and enabled elements optionally
         'adds to the codelet in this order. to preserve the order, we need the groups in separete collections, which
@@ -806,20 +806,20 @@ noTempDescr:
                 ' name goes to the hidden group, the second to disabled, the third to enabled.
                 ' A fourth distinct name matches no branch and is not added. Grouping uses
                 ' temp, the name.
-                If ic = temp Then
+                If hiddenName = temp Then
                     hiddenControlsItem.Add(li)
-                ElseIf op = temp Then
+                ElseIf disabledName = temp Then
                     disabledControlsItem.Add(li)
-                ElseIf ch = temp Then
+                ElseIf enabledName = temp Then
                     enabledControlsItem.Add(li)
-                ElseIf ic = "" Then
-                    ic = temp
+                ElseIf hiddenName = "" Then
+                    hiddenName = temp
                     hiddenControlsItem.Add(li)
-                ElseIf op = "" Then
-                    op = temp
+                ElseIf disabledName = "" Then
+                    disabledName = temp
                     disabledControlsItem.Add(li)
-                ElseIf ch = "" Then
-                    ch = temp
+                ElseIf enabledName = "" Then
+                    enabledName = temp
                     enabledControlsItem.Add(li)
                 End If
             End If
