@@ -273,7 +273,7 @@ Public Class CommentEditor
     ' gets the Collection commentLines as a comment and parses it 
     Private Sub parseComment(ByVal commentLines As Collection, ByVal newCommentStyle As commentStyle)
 
-        Dim d As CommentParser
+        Dim parser As CommentParser
 
         Dim param As ListItem
 
@@ -284,20 +284,20 @@ Public Class CommentEditor
 
         Try
             If newCommentStyle = commentStyle.vbdocmanComment Then
-                d = New VBdocmanCommentParser
+                parser = New VBdocmanCommentParser
             Else
-                d = New XmlCommentParser
+                parser = New XmlCommentParser
             End If
 
-            d.isInCommentEditor = True
+            parser.isInCommentEditor = True
 
-            d.parsedWrapper = currentWrapper
+            parser.parsedWrapper = currentWrapper
 
-            d.comment = commentLines
+            parser.comment = commentLines
 
             Dim x As Object
 
-            description = d.getDescription
+            description = parser.getDescription
 
             ' A trailing vbCr is dropped first, because correctNewLines would otherwise turn it
             ' into a trailing line break or a space in the summary.
@@ -305,23 +305,23 @@ Public Class CommentEditor
                 description = Strings.Left(description, Len(description) - 1)
             End If
             description = correctNewLines(description)
-            remarks = correctNewLines(d.getRemarks)
+            remarks = correctNewLines(parser.getRemarks)
 
-            example = correctNewLines(d.getExample)
+            example = correctNewLines(parser.getExample)
 
-            version = correctNewLines(d.getVersion)
-            author = correctNewLines(d.getAuthor)
-            revision = correctNewLines(d.getRevision)
+            version = correctNewLines(parser.getVersion)
+            author = correctNewLines(parser.getAuthor)
+            revision = correctNewLines(parser.getRevision)
 
-            user1 = correctNewLines(d.getUser1)
-            user2 = correctNewLines(d.getUser2)
-            user3 = correctNewLines(d.getUser3)
-            user4 = correctNewLines(d.getUser4)
-            user5 = correctNewLines(d.getUser5)
+            user1 = correctNewLines(parser.getUser1)
+            user2 = correctNewLines(parser.getUser2)
+            user3 = correctNewLines(parser.getUser3)
+            user4 = correctNewLines(parser.getUser4)
+            user5 = correctNewLines(parser.getUser5)
 
             ' Labels of existing references are marked so that no label is generated for them when
             ' empty.
-            see = d.getSeeList()
+            see = parser.getSeeList()
             For Each x In see
                 param = CType(x, ListItem)
                 param.dontAutoGenerateLabelIfEmpty = True
@@ -329,7 +329,7 @@ Public Class CommentEditor
 
             see = correctNewLinesInColl(see)
 
-            exceptions = d.getExceptionsList()
+            exceptions = parser.getExceptionsList()
             For Each x In exceptions
                 param = CType(x, ListItem)
                 param.dontAutoGenerateLabelIfEmpty = True
@@ -337,9 +337,9 @@ Public Class CommentEditor
 
             exceptions = correctNewLinesInColl(exceptions)
 
-            same = correctNewLines(d.getSame())
+            same = correctNewLines(parser.getSame())
 
-            params = correctNewLinesInColl(d.getParamList)
+            params = correctNewLinesInColl(parser.getParamList)
             For Each x In params
                 param = CType(x, ListItem)
 
@@ -354,7 +354,7 @@ Public Class CommentEditor
             Next x
 
             Dim settingsList As Collection
-            settingsList = d.getSettingsList()
+            settingsList = parser.getSettingsList()
 
             ' unify settings
             settings = New Collection
@@ -366,8 +366,8 @@ Public Class CommentEditor
             settings.Add(correctNewLinesInColl(CType(settingsList.Item(2), Collection)))
             settings.Add(correctNewLinesInColl(CType(settingsList.Item(3), Collection)))
 
-            returns = correctNewLines(d.getReturn)
-            includesource = correctNewLines(d.getIncludeSource)
+            returns = correctNewLines(parser.getReturn)
+            includesource = correctNewLines(parser.getIncludeSource)
 
             indentMode = oldIndentMode
 
@@ -645,7 +645,7 @@ Public Class CommentEditor
 
             Dim row As DataRow
 
-            Dim row2 As ListItem   ' column in settings
+            Dim setting As ListItem
             Dim col2 As Collection ' settings
 
             Dim constName As String
@@ -661,13 +661,13 @@ Public Class CommentEditor
 
             Dim i As Integer
             For Each row In myDataTable.Rows
-                row2 = New ListItem
-                row2.dontAutoGenerateLabelIfEmpty = True
+                setting = New ListItem
+                setting.dontAutoGenerateLabelIfEmpty = True
 
-                row2.parameter = paramName
+                setting.parameter = paramName
                 ' The name is set to the parameter, as the settings parsed from the comment are
                 ' expected to carry it.
-                row2.name = row2.parameter
+                setting.name = setting.parameter
 
                 constName = ""
                 value = ""
@@ -691,11 +691,11 @@ Public Class CommentEditor
                 ' Rows whose three cells are all null are skipped, so an untouched new row in the
                 ' grid adds no setting.
                 If isInList Then
-                    row2.constant = constName
-                    row2.constantValue = value
-                    row2.label = descr
+                    setting.constant = constName
+                    setting.constantValue = value
+                    setting.label = descr
 
-                    col.Add(row2)
+                    col.Add(setting)
                 End If
             Next
 

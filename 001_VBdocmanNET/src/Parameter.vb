@@ -228,8 +228,8 @@ Public Class Parameter
         Dim hasPassingKeyword As Boolean
         hasPassingKeyword = False
 
-        ' hasPassingKeyword marks that an explicit passing keyword leads the line. "ByVal " and "ByRef "
-        ' have the same length, so one skip covers both.
+        ' hasPassingKeyword marks that an explicit passing keyword leads the line. "ByVal " and
+        ' "ByRef " have the same length, so one skip covers both.
         index = findTokenNotInQuote(line, "ByRef ", 1)
         If index <> 0 Then
             hasPassingKeyword = True

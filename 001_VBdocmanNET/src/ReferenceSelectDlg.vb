@@ -358,7 +358,7 @@ Public Class ReferenceSelectDlg
                     index = InStr(s, ".")
                 End While
 
-                ' The final match compares the full canonical link canonicalLink, not the last segment, so
+                ' The final match compares the full canonical link, not the last segment, so
                 ' overloads with the same name are told apart. Without a match no node is
                 ' selected, and the tree is not focused, which would select its first node.
                 TreeView1.SelectedNode = Nothing

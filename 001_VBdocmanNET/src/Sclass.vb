@@ -54,17 +54,17 @@ Public Class Sclass
                 Return Nothing
             End If
             result = superClassWrapper
-            Dim b As EnvDTE.CodeClass = [base]
+            Dim baseClass As EnvDTE.CodeClass = [base]
 
-            If b Is Nothing Then
+            If baseClass Is Nothing Then
                 Return result
             End If
 
             ' Not stored in the cache, so each call without a stored wrapper builds a new one.
             If result Is Nothing Then
                 result = New Sclass()
-                result.member = b
-                result.cmo = b
+                result.member = baseClass
+                result.cmo = baseClass
 
 
             End If
@@ -77,17 +77,17 @@ Public Class Sclass
 
     ' true if superclass considered the superclass of this class - including indirectly
     Public Overrides Function isSubclassOf(ByVal superclass As String) As Boolean
-        Dim b As Boolean = False
+        Dim result As Boolean = False
         If kind = EnvDTE.vsCMElement.vsCMElementClass Then
-            b = isInSuperClassList(superclass)
+            result = isInSuperClassList(superclass)
         End If
-        Return b
+        Return result
 
     End Function
 
 
     Private Function isInSuperClassList(ByVal classFullName As String) As Boolean
-        Dim b As Boolean = False ' before Option Strict ON had no initialization ....
+        Dim found As Boolean = False
         Dim li As ListItem
 
         Try
@@ -96,12 +96,12 @@ Public Class Sclass
             ' a match.
             For Each li In Globals.store.getSuperClassesList(Me)
                 If li.label = classFullName Then
-                    b = True
+                    found = True
                 End If
             Next
-        Catch k As Exception
+        Catch ex As Exception
         End Try
-        Return b
+        Return found
     End Function
 
     ' caching speeds up tremendously !!!
@@ -109,13 +109,13 @@ Public Class Sclass
         Get
             Try
                 If cachedSuperClassWrapper Is Nothing Then
-                    Dim b As Wrapper = Nothing
+                    Dim superClass As Wrapper = Nothing
 
                     ' A missing key makes Collection.Item throw, so the result is Nothing and
                     ' nothing is cached.
-                    b = DirectCast(Globals.store.classes.Item(baseFullName), Wrapper)
-                    cachedSuperClassWrapper = b
-                    Return b
+                    superClass = DirectCast(Globals.store.classes.Item(baseFullName), Wrapper)
+                    cachedSuperClassWrapper = superClass
+                    Return superClass
                 Else
                     Return cachedSuperClassWrapper
                 End If
@@ -137,54 +137,52 @@ Public Class Sclass
 
     ' everything up to but without body and keyword end class - first top down, then bottom up
     Public Overrides Function getDeclaration() As String
-        Dim v As String = Nothing
+        Dim declaration As String = Nothing
         Try
             If cachedDeclaration IsNot Nothing Then
                 Return cachedDeclaration
             End If
-            Dim e As EnvDTE.EditPoint = startPoint
-            v = getWholeLine(e.Line, e)
-            v = cutTrailingComment(v)
+            Dim ep As EnvDTE.EditPoint = startPoint
+            declaration = getWholeLine(ep.Line, ep)
+            declaration = cutTrailingComment(declaration)
             Try
 
 
                 ' if next line is a continuation => take it too
-                Dim a As Integer = e.Line
-                Dim temp As String = getLine(a, e)
+                Dim lineNum As Integer = ep.Line
+                Dim temp As String = getLine(lineNum, ep)
 
                 ' Stops at the first line that is not Inherits, Implements or blank.
                 While isPartOfDeclaration(temp)
                     ' don't modify StartPoint => unreliable
-                    temp = getWholeLine(a, e)
+                    temp = getWholeLine(lineNum, ep)
 
                     ' Blank lines keep the scan going but are not added to the text.
                     If Globals.LTrimAlsoTabs(temp) <> "" Then
                         temp = cutTrailingComment("   " & temp)
                         ' Lines are joined with vbCr, which getImplements splits on.
-                        v = v & vbCr & temp
+                        declaration = declaration & vbCr & temp
                     End If
 
 
-                    a = e.Line
-                    temp = getLine(a, e)
+                    lineNum = ep.Line
+                    temp = getLine(lineNum, ep)
                 End While
             Catch ex As Exception
             End Try
 
-            v = normalizeDeclaration(v)
+            declaration = normalizeDeclaration(declaration)
             ' Cached only when the outer block succeeds.
-            cachedDeclaration = v
+            cachedDeclaration = declaration
         Catch ex As Exception
         End Try
-        Return v
+        Return declaration
     End Function
 
 
     ' everything up to but without body and keyword end sub - first left to right, then top down, then bottom up
     Public Overrides Function getOneLineDeclaration() As String
-        Dim result As String = getDeclaration()
-
-        Return result
+        Return getDeclaration()
     End Function
 
     ' same like decl without function xxx
@@ -207,7 +205,7 @@ Public Class Sclass
     Public Overrides Function getImplements() As Collection
         Dim implemented As String, result As Collection
 
-        Dim a As Long
+        Dim i As Long
         If cachedImplements IsNot Nothing Then
             Return cachedImplements
         End If
@@ -215,26 +213,26 @@ Public Class Sclass
         ' takes the implements
         result = New Collection()
 
-        Dim b As String() = Split(getOneLineDeclaration(), vbCr, -1, CompareMethod.Binary)
+        Dim lines As String() = Split(getOneLineDeclaration(), vbCr, -1, CompareMethod.Binary)
 
-        Dim s As String
+        Dim line As String
 
 
-        For a = 0 To UBound(b)
+        For i = 0 To UBound(lines)
 
             Try
-                s = LTrim(b(a))
-                s = Globals.LTrimAlsoTabs(s)
+                line = LTrim(lines(i))
+                line = Globals.LTrimAlsoTabs(line)
 
 
                 ' Mid from 12 skips "Implements ", e.g. "Implements IFoo" gives "IFoo".
-                If (Left(s, 11) = "Implements ") Then
-                    implemented = LTrim(Mid(s, 12))
+                If (Left(line, 11) = "Implements ") Then
+                    implemented = LTrim(Mid(line, 12))
                     implemented = coerceToClassOrInterfaceName(implemented)
                     If Not implemented Is Nothing Then
-                        Dim g As ListItem = New ListItem()
-                        g.name = implemented
-                        result.Add(g)
+                        Dim item As ListItem = New ListItem()
+                        item.name = implemented
+                        result.Add(item)
                     End If
 
                 End If

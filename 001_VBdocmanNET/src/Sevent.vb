@@ -218,36 +218,36 @@ Public Class Sevent
     ''' </summary>
     Public Overrides Function generateVBdocmanComment() As Microsoft.VisualBasic.Collection
         Try
-            Dim getVBdocmanComment As Microsoft.VisualBasic.Collection
-            getVBdocmanComment = New Microsoft.VisualBasic.Collection
-            Dim st As String = ""
+            Dim lines As Microsoft.VisualBasic.Collection
+            lines = New Microsoft.VisualBasic.Collection
+            Dim line As String = ""
 
-            getVBdocmanComment.Add(st)
+            lines.Add(line)
 
             If Globals.addParam Then
                 Dim p As Parameter
                 For Each p In getParamCollection()
                     Try
-                        st = "@param        " & p.paramName
-                        getVBdocmanComment.Add(st)
+                        line = "@param        " & p.paramName
+                        lines.Add(line)
                     Catch e As Exception
                     End Try
                 Next
             End If
 
             If Globals.addReturn Then
-                st = "@return"
-                getVBdocmanComment.Add(st)
+                line = "@return"
+                lines.Add(line)
             End If
 
             If Globals.addException Then
-                st = "@exception"
-                getVBdocmanComment.Add(st)
+                line = "@exception"
+                lines.Add(line)
             End If
 
-            getVBdocmanComment = appendCommonVBdocmanTags(getVBdocmanComment)
+            lines = appendCommonVBdocmanTags(lines)
 
-            Return getVBdocmanComment
+            Return lines
         Catch e As Exception
         End Try
     End Function

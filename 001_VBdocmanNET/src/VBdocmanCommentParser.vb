@@ -133,8 +133,8 @@ Public Class VBdocmanCommentParser
             firstWS = 0&
         Else
             ' If only one kind of blank occurs, the missing position is set one past the found
-            ' one so the comparison below picks the found one. Example: for "a b", tabPos = 0 and
-            ' spacePos = 2, so tabPos becomes 3 and 2 is returned.
+            ' one so the comparison below picks the found one. Example: for "a b", tabPos = 0
+            ' and spacePos = 2, so tabPos becomes 3 and 2 is returned.
             If tabPos = 0& Then
                 tabPos = spacePos + 1&
             End If

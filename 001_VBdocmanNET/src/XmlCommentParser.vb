@@ -364,13 +364,13 @@ Public Class XmlCommentParser
                     If TypeName(obj) = "CodeParameter" Then
                         Dim item As ListItem
                         Dim param As Parameter
-                        Dim cp1 As CodeParameter
-                        cp1 = CType(obj, CodeParameter)
-                        param = New Parameter(cp1)
+                        Dim codeParam As CodeParameter
+                        codeParam = CType(obj, CodeParameter)
+                        param = New Parameter(codeParam)
 
                         'Construct item
                         item = New ListItem
-                        item.parameter = cp1.Name
+                        item.parameter = codeParam.Name
                         If param.isOptional Then
                             item.label = "Optional."
                             If param.defaultValue <> "" Then
@@ -390,7 +390,7 @@ Public Class XmlCommentParser
                             ' Collection keys compare case-insensitively, so "count" in the
                             ' comment matches a parameter named Count. A missing key throws
                             ' and leaves descr empty.
-                            descr = CType(paramColl.Item(cp1.Name), ListItem).label
+                            descr = CType(paramColl.Item(codeParam.Name), ListItem).label
                         Catch exp As Exception
                             'well forget about it then
                         End Try

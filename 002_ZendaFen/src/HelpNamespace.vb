@@ -17,8 +17,8 @@ Friend Class HelpNamespace
     Private mnamespaceName As String = ""
     Private mhxcPath As String = ""
     ''' <summary>
-    ''' mdescription has no initializer, so description is Nothing until it is set. Len of Nothing is 0, so
-    ''' the lengths still work.
+    ''' mdescription has no initializer, so description is Nothing until it is set. Len of Nothing
+    ''' is 0, so the lengths still work.
     ''' </summary>
     Private mdescription As String
     Private pos As Long = -1
