@@ -146,48 +146,48 @@ Public Class Sproperty
             Select Case parent.Kind
 
                 Case EnvDTE.vsCMElement.vsCMElementClass
-                    Dim vbc As EnvDTE.CodeClass
+                    Dim baseClass As EnvDTE.CodeClass
                     ' Only the first base is followed at each level. The loop ends when
-                    ' Bases.Item(1) throws, which sets vbc to Nothing.
-                    vbc = CType(CType(parent, EnvDTE.CodeClass).Bases.Item(1), EnvDTE.CodeClass)
+                    ' Bases.Item(1) throws, which sets baseClass to Nothing.
+                    baseClass = CType(CType(parent, EnvDTE.CodeClass).Bases.Item(1), EnvDTE.CodeClass)
                     Dim member As Sproperty
-                    While Not vbc Is Nothing
+                    While Not baseClass Is Nothing
 
                         Try
                             ' The lookup key is the base's full name, the property name and
                             ' getParamList, so only a base property with the same parameter text
                             ' matches. A missing key throws and is skipped.
-                            member = CType(store.properties.Item(vbc.FullName & "." & Me.name & Me.getParamList), Sproperty)
+                            member = CType(store.properties.Item(baseClass.FullName & "." & Me.name & Me.getParamList), Sproperty)
                             If Not member Is Nothing Then
                                 Return member
                             End If
                         Catch ex As Exception
                         End Try
                         Try
-                            vbc = CType(vbc.Bases.Item(1), EnvDTE.CodeClass)
+                            baseClass = CType(baseClass.Bases.Item(1), EnvDTE.CodeClass)
                         Catch ex1 As Exception
-                            vbc = Nothing
+                            baseClass = Nothing
                         End Try
                     End While
                 Case EnvDTE.vsCMElement.vsCMElementInterface
 
-                    Dim vbi As EnvDTE.CodeInterface
+                    Dim baseInterface As EnvDTE.CodeInterface
                     ' Interfaces are walked the same way, again through the first base only.
-                    vbi = CType(CType(parent, EnvDTE.CodeInterface).Bases.Item(1), EnvDTE.CodeInterface)
+                    baseInterface = CType(CType(parent, EnvDTE.CodeInterface).Bases.Item(1), EnvDTE.CodeInterface)
                     Dim member As Sproperty
-                    While Not vbi Is Nothing
+                    While Not baseInterface Is Nothing
 
                         Try
-                            member = CType(store.properties.Item(vbi.FullName & "." & Me.name & Me.getParamList), Sproperty)
+                            member = CType(store.properties.Item(baseInterface.FullName & "." & Me.name & Me.getParamList), Sproperty)
                             If Not member Is Nothing Then
                                 Return member
                             End If
                         Catch ex As Exception
                         End Try
                         Try
-                            vbi = CType(vbi.Bases.Item(1), EnvDTE.CodeInterface)
+                            baseInterface = CType(baseInterface.Bases.Item(1), EnvDTE.CodeInterface)
                         Catch ex1 As Exception
-                            vbi = Nothing
+                            baseInterface = Nothing
                         End Try
                     End While
             End Select
@@ -258,14 +258,14 @@ Public Class Sproperty
             Else
                 ret = "("
                 Dim c As EnvDTE.CodeElement
-                Dim nam As EnvDTE.CodeParameter
+                Dim param As EnvDTE.CodeParameter
                 For Each c In col
-                    nam = CType(c, EnvDTE.CodeParameter)
+                    param = CType(c, EnvDTE.CodeParameter)
                     ' Full type names joined without spaces, as in "(System.Int32,System.String)".
                     ' An empty list gives "".
                     If comma Then ret &= ","
-                    ret &= nam.Type.AsFullName
-                    ret &= getArrayParentheses(nam, "[", "]")
+                    ret &= param.Type.AsFullName
+                    ret &= getArrayParentheses(param, "[", "]")
                     comma = True
                 Next
                 ret &= ")"
@@ -273,9 +273,7 @@ Public Class Sproperty
             Return ret
         Else
 
-            Dim col As New Collection
-            Dim dec As String = getOneLineDeclaration()
-            col = Parameter.parseParamsFromDeclaration(dec, DTE)
+            Dim col As Collection = Parameter.parseParamsFromDeclaration(getOneLineDeclaration(), DTE)
             Dim ret As String
             If col.Count = 0 Then
                 ret = ""
@@ -357,13 +355,13 @@ Public Class Sproperty
             Else
                 ret = "("
                 Dim c As EnvDTE.CodeElement
-                Dim nam As EnvDTE.CodeParameter
+                Dim param As EnvDTE.CodeParameter
                 For Each c In col
-                    nam = CType(c, EnvDTE.CodeParameter)
+                    param = CType(c, EnvDTE.CodeParameter)
                     If comma Then ret &= ", "
                     ' AsString gives the short type names used on the page, separated by ", ".
-                    ret &= nam.Type.AsString
-                    ret &= getArrayParentheses(nam, "(", ")")
+                    ret &= param.Type.AsString
+                    ret &= getArrayParentheses(param, "(", ")")
                     comma = True
                 Next
                 ret &= ")"

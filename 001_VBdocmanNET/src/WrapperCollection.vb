@@ -238,7 +238,7 @@ Public Class WrapperCollection
 
 #Region " Private Members "
 
-        Private aray() As Wrapper
+        Private items() As Wrapper
         Private lastPosition As Integer = 0
         Private cursor As Integer = 0
 
@@ -247,7 +247,7 @@ Public Class WrapperCollection
 #Region " Constructors "
 
         Sub New(ByVal arr() As Wrapper, ByVal lastpos As Integer)
-            aray = arr
+            items = arr
             lastPosition = lastpos
         End Sub
 
@@ -280,7 +280,7 @@ Public Class WrapperCollection
                     Throw New InvalidOperationException("")
                 End If
 
-                Current = aray(cursor)
+                Current = items(cursor)
             End Get
         End Property
 
