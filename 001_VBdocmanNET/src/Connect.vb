@@ -156,9 +156,6 @@ Public Class Connect
             If connectMode = Extensibility.ext_ConnectMode.ext_cm_External Then
                 Exit Sub
             End If
-            Dim addInInstance As EnvDTE.AddIn
-            addInInstance = CType(addInInst, EnvDTE.AddIn)
-
             Try
                 ' Each Add routine catches its own errors, so one missing bar does not stop the
                 ' others. The event hookups below share this Try, so a failure in one leaves the

@@ -138,7 +138,7 @@ Public Class ProgressDlg
             End Select
 
             hWnd = exec.GetDesktopWindow()
-            rVal = exec.ShellExecute(CInt(hWnd), "Open", strFileName, "", "C:\", 1)
+            rVal = exec.ShellExecute(CInt(hWnd), "Open", strFileName, "", "C:\", exec.SW_SHOWNORMAL)
 
             ' ShellExecute returns 32 or less on failure.
             If rVal <= 32 Then

@@ -28,7 +28,7 @@ Module exec
             batchFile = Globals.outputPath
             Dim cmd, batch As String
             Dim ind As Long
-            Dim str1 As String
+            Dim output As String
             Dim justExec As Boolean
 
             ' Prepare temporary batch file name
@@ -73,9 +73,9 @@ Module exec
                 addToLog("ERROR: Cannot create or execute batch file.")
                 Exit Sub
             End If
-            justExec = ExecCmd(batchFile, str1)
+            justExec = ExecCmd(batchFile, output)
 
-            addToLog(str1)
+            addToLog(output)
 
         Catch ex As Exception
             addToLog("ERROR: Cannot create and execute batch file.")
